@@ -16,7 +16,6 @@ Partial Public Class Form1
     Private WithEvents PaneauAuteur As Panel
     Private WithEvents PaneauTableau As Panel
     Private WithEvents PaneauEmprunt As Panel
-    Private WithEvents PaneauRetour As Panel
     Private WithEvents PaneauInventaire As Panel
     Private WithEvents TabLivre As TabControl
     Private WithEvents LivrePage1 As TabPage

@@ -90,19 +90,6 @@ Partial Public Class Form1
         SearchResult(0, 0)
     End Sub
 
-#Region "Properties"
-
-
-    Private Property PaneauInventaire As Panel
-    Private Property PaneauPrincipal As Panel
-    Private Property PaneauAuteur As Panel
-    Private Property PaneauRecherche As Panel
-    Private Property PaneauTableau As Panel
-    Private Property PaneauEmprunt As Panel
-    Private Property PaneauRetour As Panel
-    Private Property TabLivre As TabControl
-#End Region
-
     ''' <summary>
     ''' Holds the menu items and click arguments for two context-menu entries. Each handler forwards
     ''' its stored pair to MyContextMenuItem_Clicked, so ContextOwner must be set before either
@@ -210,6 +197,8 @@ Partial Public Class Form1
     ''' Link-click state for one search result. All six links run the same search with the stored
     ''' score and index.
     ''' </summary>
+    Friend Delegate Sub VoidCallback()
+
     Friend NotInheritable Class SearchLinkHandlers
         Public ScoreValue As Single
         Public ResultIndex As Integer

@@ -571,7 +571,7 @@ Partial Public Class Form1
 
                                                                                                              Case "TableEmprunt"
                                                                                                                  With PanelParent
-                                                                                                                     .Font = New Font(PanelParent.Font.Name, FindNewSize(Value:=8.25, Control:=PaneauRecherche))
+                                                                                                                     .Font = New Font(PanelParent.Font.Name, FindNewSize(DesiredSize:=8.25, sender:=PaneauRecherche))
                                                                                                                  End With
 
                                                                                                          End Select

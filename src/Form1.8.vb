@@ -8,7 +8,6 @@ Partial Public Class Form1
     Inherits Form
 
 #Region "Definitions des objets globaux"
-    Private Property PaneauInventaire As Panel
 
 #End Region
 #Region "ToolStripMenus"

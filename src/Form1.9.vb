@@ -254,9 +254,10 @@ Partial Public Class Form1
             .Text = "Choisir Element"
         End With
 
-        ' The lambda captures this line's own controls, so the handler receives them directly
+        ' The line state holds this line's own controls, so the handler receives them directly
         ' without looking them up by name.
-        AddHandler InventoryTextBoxNum.KeyUp, Sub(KeySender As Object, KeyArgs As KeyEventArgs) OnSecondInventoryIdKeyDown(KeySender, KeyArgs, InventoryTextBoxNum, InventoryComboBox, Ligne, InventoryTextBox)
+        Dim LineState As New InventoryLineState(Nothing) With {.SecondInventoryIdTextBox = InventoryTextBoxNum, .SecondInventoryCombo = InventoryComboBox, .SecondControlIndex = Ligne, .SecondResultBox = InventoryTextBox, .InventoryOwnerSecond = Me}
+        AddHandler InventoryTextBoxNum.KeyUp, AddressOf LineState.OnSecondInventoryIdKeyDown
 
         If Ligne < 6 Then
             ButtonAdd = New Button

@@ -1,0 +1,67 @@
+' Empty members that the open issues fill; each one leaves this file when its issue writes it.
+Partial Public Class Form1
+    ' Books and authors: new book, new author, save and edit a book, the Dewey picker
+    Private Sub NouveauLivreToolStripMenuItem_Click(sender As Object, e As EventArgs)
+    End Sub
+    ' Books and authors: new book, new author, save and edit a book, the Dewey picker
+    Private Sub NouvelAuteurToolStripMenuItem_Click(sender As Object, e As EventArgs)
+    End Sub
+    ' Books and authors: new book, new author, save and edit a book, the Dewey picker
+    Private Sub SubmitBook_Click(sender As Object, e As EventArgs)
+    End Sub
+    ' Borrowers, lending, returns and restocking
+    Private Sub NouvelEmprunteurToolStripMenuItem_Click(sender As Object, e As EventArgs)
+    End Sub
+    ' Borrowers, lending, returns and restocking
+    Private Sub BorrowBook_Click(sender As Object, e As EventArgs)
+    End Sub
+    ' Borrowers, lending, returns and restocking
+    Private Sub BorrowerChange(sender As Object, e As EventArgs)
+    End Sub
+    ' Borrowers, lending, returns and restocking
+    Private Sub BorrowSubmit(sender As Object, e As EventArgs)
+    End Sub
+    ' Borrowers, lending, returns and restocking
+    Private Sub ReturnBookSubmit(sender As Object, e As EventArgs)
+    End Sub
+    ' Borrowers, lending, returns and restocking
+    Private Sub RemiseStockConfirm(sender As Object, e As EventArgs)
+    End Sub
+    ' Search: the search screen, its full-text index and its result pages
+    Private Sub ChercherLivreToolStripMenuItem_Click(sender As Object, e As EventArgs)
+    End Sub
+    ' Search: the search screen, its full-text index and its result pages
+    Private Sub WrkDeployDoWork(sender As Object, e As ComponentModel.DoWorkEventArgs)
+    End Sub
+    ' Search: the search screen, its full-text index and its result pages
+    Private Sub WrkDeployCompleted(sender As Object, e As ComponentModel.RunWorkerCompletedEventArgs)
+    End Sub
+    ' Stock-taking (Inventaire): initialise, correct, finalise
+    Private Sub CorrectionInventaireToolStripMenuItem_Click(sender As Object, e As EventArgs)
+    End Sub
+End Class
+
+' Books and authors: new book, new author, save and edit a book, the Dewey picker
+Public Class Dewey
+    Inherits Form
+    Public DeweyValue As String
+End Class
+
+' Table views: books, authors, borrowers, Dewey table, borrower management
+Public Class MasterControl
+    Inherits DataGridView
+    Friend childView As detailControl
+End Class
+
+' Stock-taking (Inventaire): initialise, correct, finalise
+Public Class InventoryStatusEmprunt
+    Inherits Form
+    Public Ligne As Integer
+    Public Emprunteur As Integer
+End Class
+
+' Stock-taking (Inventaire): initialise, correct, finalise
+Public Class InventoryStatusCancel
+    Inherits Form
+    Public Ligne As Integer
+End Class

@@ -1,0 +1,83 @@
+Imports System.Data.SQLite
+Imports System.Reflection
+
+<Assembly: CollectionBehavior(DisableTestParallelization:=True)>
+
+''' <summary>
+''' Runs the program's main form as the program does (its default instance, so Biblio and the
+''' other classes reach it through Form1), on a library of its own under a fresh HOME.
+''' </summary>
+Friend Class Library
+    Implements IDisposable
+
+    Public ReadOnly Home As String
+    ''' <summary>The text of every message box shown while the library was open, answered with its default button.</summary>
+    Public ReadOnly Messages As New List(Of String)
+    Private WithEvents Watcher As New Timer With {.Interval = 100}
+
+    ''' <summary>
+    ''' Mono reads HOME (My Documents) once per process, so the test command gives it a scratch
+    ''' folder, and each library starts by emptying the program's folder there.
+    ''' </summary>
+    Public Sub New()
+        Home = Environment.GetFolderPath(Environment.SpecialFolder.MyDocuments)
+        If Not Home.StartsWith(Path.GetTempPath()) Then Throw New InvalidOperationException("Run the tests with HOME set to a scratch folder, as README says.")
+        If Directory.Exists(Path.Combine(Home, "BookShare")) Then Directory.Delete(Path.Combine(Home, "BookShare"), True)
+        Watcher.Start()
+    End Sub
+
+    Public ReadOnly Property DataDir As String
+        Get
+            Return Path.Combine(Home, "BookShare", "database")
+        End Get
+    End Property
+
+    ''' <summary>Shows the main form: its Load builds the screens on the user's database.</summary>
+    Public Function Start() As Book_Share.Form1
+        Dim form As Book_Share.Form1 = Book_Share.My.MyProject.Forms.Form1
+        form.Show()
+        Application.DoEvents()
+        Return form
+    End Function
+
+    ''' <summary>Closes the main form as the user does; the next Start makes a new one.</summary>
+    Public Sub [Stop]()
+        Book_Share.My.MyProject.Forms.Form1.Close()
+        Book_Share.My.MyProject.Forms.Form1 = Nothing
+    End Sub
+
+    Public Function Query(sql As String) As List(Of Object())
+        Dim rows As New List(Of Object())
+        Using con As New SQLiteConnection("Data Source=" & Path.Combine(DataDir, "BookShare.db"))
+            con.Open()
+            Using reader = New SQLiteCommand(sql, con).ExecuteReader()
+                While reader.Read()
+                    Dim row(reader.FieldCount - 1) As Object
+                    reader.GetValues(row)
+                    rows.Add(row)
+                End While
+            End Using
+        End Using
+        Return rows
+    End Function
+
+    ''' <summary>A private field of the form (a WithEvents one is stored as "_" and its name).</summary>
+    Public Shared Function Field(Of T)(target As Object, name As String) As T
+        Dim flags = BindingFlags.Instance Or BindingFlags.NonPublic Or BindingFlags.Public
+        Dim info = If(target.GetType().GetField(name, flags), target.GetType().GetField("_" & name, flags))
+        Return CType(info.GetValue(target), T)
+    End Function
+
+    Private Sub Answer(sender As Object, e As EventArgs) Handles Watcher.Tick
+        For Each box As Form In Application.OpenForms.Cast(Of Form)().Where(Function(f) f.Modal).ToList()
+            Dim text As FieldInfo = box.GetType().GetField("msgbox_text", BindingFlags.Instance Or BindingFlags.NonPublic)
+            Messages.Add(If(text Is Nothing, box.Text, CStr(text.GetValue(box))))
+            box.Close()
+        Next
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        Watcher.Dispose()
+        If Book_Share.My.MyProject.Forms.Form1 IsNot Nothing Then [Stop]()
+    End Sub
+End Class
