@@ -332,7 +332,7 @@ Public Class Biblio
                 ' typed in the first part acts as a wildcard. Letter codes such as "BD" also have
                 ' to exist as a Value in Dewey to pass.
                 cmd = New System.Data.SQLite.SQLiteCommand("SELECT * FROM Dewey WHERE Value LIKE @VALUE;", Con)
-                cmd.Parameters.Add("@Value", DbType.String).Value = ResultDewey(0)
+                cmd.Parameters.Add("@VALUE", DbType.String).Value = ResultDewey(0)
                 Dim Sql As System.Data.SQLite.SQLiteDataReader = cmd.ExecuteReader()
                 If Sql.HasRows = False Then
                     MsgBox("La Valeur de Cotation n'est pas définie dans la Table [Dewey]" & vbNewLine & "Veuillez ajouter cette Valeur dans la Table [Dewey] avant de poursuivre")

@@ -1,14 +1,5 @@
 ' Empty members that the open issues fill; each one leaves this file when its issue writes it.
 Partial Public Class Form1
-    ' Books and authors: new book, new author, save and edit a book, the Dewey picker
-    Private Sub NouveauLivreToolStripMenuItem_Click(sender As Object, e As EventArgs)
-    End Sub
-    ' Books and authors: new book, new author, save and edit a book, the Dewey picker
-    Private Sub NouvelAuteurToolStripMenuItem_Click(sender As Object, e As EventArgs)
-    End Sub
-    ' Books and authors: new book, new author, save and edit a book, the Dewey picker
-    Private Sub SubmitBook_Click(sender As Object, e As EventArgs)
-    End Sub
     ' Borrowers, lending, returns and restocking
     Private Sub NouvelEmprunteurToolStripMenuItem_Click(sender As Object, e As EventArgs)
     End Sub
@@ -39,12 +30,6 @@ Partial Public Class Form1
     ' Stock-taking (Inventaire): initialise, correct, finalise
     Private Sub CorrectionInventaireToolStripMenuItem_Click(sender As Object, e As EventArgs)
     End Sub
-End Class
-
-' Books and authors: new book, new author, save and edit a book, the Dewey picker
-Public Class Dewey
-    Inherits Form
-    Public DeweyValue As String
 End Class
 
 ' Table views: books, authors, borrowers, Dewey table, borrower management

@@ -13,6 +13,8 @@ Friend Class Library
     Public ReadOnly Home As String
     ''' <summary>The text of every message box shown while the library was open, answered with its default button.</summary>
     Public ReadOnly Messages As New List(Of String)
+    ''' <summary>How to answer the next dialogs that are not message boxes; one left unanswered is closed.</summary>
+    Public ReadOnly Dialogs As New Queue(Of Action(Of Form))
     Private WithEvents Watcher As New Timer With {.Interval = 100}
 
     ''' <summary>
@@ -68,11 +70,32 @@ Friend Class Library
         Return CType(info.GetValue(target), T)
     End Function
 
+    ''' <summary>Calls a method of the form, private ones too.</summary>
+    Public Shared Function [Call](target As Object, name As String, ParamArray args As Object()) As Object
+        Return target.GetType().GetMethod(name, BindingFlags.Instance Or BindingFlags.NonPublic Or BindingFlags.Public).Invoke(target, args)
+    End Function
+
+    ''' <summary>Clicks a control or menu item of the form as the user does; the handlers get it as sender.</summary>
+    Public Shared Sub Click(target As Object, name As String)
+        Dim item = Field(Of Object)(target, name)
+        If TypeOf item Is ToolStripItem Then
+            DirectCast(item, ToolStripItem).PerformClick()
+        Else
+            [Call](item, "OnClick", EventArgs.Empty)
+        End If
+    End Sub
+
     Private Sub Answer(sender As Object, e As EventArgs) Handles Watcher.Tick
         For Each box As Form In Application.OpenForms.Cast(Of Form)().Where(Function(f) f.Modal).ToList()
             Dim text As FieldInfo = box.GetType().GetField("msgbox_text", BindingFlags.Instance Or BindingFlags.NonPublic)
-            Messages.Add(If(text Is Nothing, box.Text, CStr(text.GetValue(box))))
-            box.Close()
+            If text IsNot Nothing Then
+                Messages.Add(CStr(text.GetValue(box)))
+                box.Close()
+            ElseIf Dialogs.Count > 0 Then
+                Dialogs.Dequeue()(box)
+            Else
+                box.Close()
+            End If
         Next
     End Sub
 
