@@ -1108,14 +1108,14 @@ TARDIS:
         Try
             Con.Open()
             ' Scans every borrower row, including System, Inventory and inactive ones. A pseudo
-            ' counts as taken when it equals a stored pseudo or a stored "Name FirstName" string.
-            ' Comparisons are exact.
+            ' counts as taken when it equals a stored pseudo or a stored "Name FirstName" string; an
+            ' empty pseudo is never taken. Comparisons are exact.
             cmd.CommandText = "SELECT Name || ' ' || FirstName AS Emprunteur, Pseudo FROM Emprunteur;"
             ReaderSql = cmd.ExecuteReader()
             Dim CmpNom As String = ""
             While ReaderSql.Read
                 CmpNom = Nom & " " & Prénom
-                If Pseudo = ReaderSql.GetValue(1).ToString Or Pseudo = ReaderSql.GetValue(0).ToString Then
+                If Pseudo <> "" And (Pseudo = ReaderSql.GetValue(1).ToString Or Pseudo = ReaderSql.GetValue(0).ToString) Then
                     PseudoTrouve = True
                 End If
                 ' With both names empty CmpNom is " ", and this guard stops it matching rows whose

@@ -83,6 +83,9 @@ Partial Public Class Form1
 
         AddHandler MyContextMenu.Opening, AddressOf MyContextMenu_Opening
         AddHandler MyContextMenu.ItemClicked, AddressOf MyContextMenuItem_Clicked
+        ' Under Mono the preview holds a ToolBar whose Print button does not print by itself.
+        Dim PreviewBar As ToolBar = TryCast(previewdialog.Controls(0), ToolBar)
+        If PreviewBar IsNot Nothing Then AddHandler PreviewBar.ButtonClick, AddressOf PreviewPrint
 
         Me.Text = My.Application.Info.Title + " - " + String.Format("Version {0}.{1: 00}", My.Application.Info.Version.Major, My.Application.Info.Version.Minor)
         With PaneauGauche

@@ -111,8 +111,8 @@ Partial Public Class Form1
                 ' The toolbar is found by its position in the preview's Controls. The same dialog
                 ' is used by the inventory print, which hides the close button and control box, so
                 ' each path sets both.
-                Dim previewtoolstrip As ToolStrip = CType(previewdialog.Controls(1), ToolStrip)
-                previewtoolstrip.Items("closeToolStripButton").Visible = True
+                Dim previewtoolstrip As ToolStrip = TryCast(previewdialog.Controls(1), ToolStrip)
+                If previewtoolstrip IsNot Nothing Then previewtoolstrip.Items("closeToolStripButton").Visible = True
                 previewdialog.ControlBox = True
 
                 previewdialog.ShowDialog(Me)
@@ -342,10 +342,10 @@ Partial Public Class Form1
             pdcModel.DefaultPageSettings.Landscape = False
 
             previewdialog.Document = pdcModel
-            Dim previewtoolstrip As ToolStrip = CType(previewdialog.Controls(1), ToolStrip)
+            Dim previewtoolstrip As ToolStrip = TryCast(previewdialog.Controls(1), ToolStrip)
             ' The close button and control box are hidden so the inventory preview cannot be
             ' dismissed from its toolbar or title bar.
-            previewtoolstrip.Items("closeToolStripButton").Visible = False
+            If previewtoolstrip IsNot Nothing Then previewtoolstrip.Items("closeToolStripButton").Visible = False
             previewdialog.ControlBox = False
 
             previewdialog.ShowDialog(Me)

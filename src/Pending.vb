@@ -1,23 +1,5 @@
 ' Empty members that the open issues fill; each one leaves this file when its issue writes it.
 Partial Public Class Form1
-    ' Borrowers, lending, returns and restocking
-    Private Sub NouvelEmprunteurToolStripMenuItem_Click(sender As Object, e As EventArgs)
-    End Sub
-    ' Borrowers, lending, returns and restocking
-    Private Sub BorrowBook_Click(sender As Object, e As EventArgs)
-    End Sub
-    ' Borrowers, lending, returns and restocking
-    Private Sub BorrowerChange(sender As Object, e As EventArgs)
-    End Sub
-    ' Borrowers, lending, returns and restocking
-    Private Sub BorrowSubmit(sender As Object, e As EventArgs)
-    End Sub
-    ' Borrowers, lending, returns and restocking
-    Private Sub ReturnBookSubmit(sender As Object, e As EventArgs)
-    End Sub
-    ' Borrowers, lending, returns and restocking
-    Private Sub RemiseStockConfirm(sender As Object, e As EventArgs)
-    End Sub
     ' Search: the search screen, its full-text index and its result pages
     Private Sub ChercherLivreToolStripMenuItem_Click(sender As Object, e As EventArgs)
     End Sub

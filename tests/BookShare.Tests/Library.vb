@@ -15,6 +15,9 @@ Friend Class Library
     Public ReadOnly Messages As New List(Of String)
     ''' <summary>How to answer the next dialogs that are not message boxes; one left unanswered is closed.</summary>
     Public ReadOnly Dialogs As New Queue(Of Action(Of Form))
+    ''' <summary>The buttons that answer the next message boxes; one left unanswered is closed.</summary>
+    Public ReadOnly Answers As New Queue(Of DialogResult)
+    Private ReadOnly Answering As New HashSet(Of Form)
     Private WithEvents Watcher As New Timer With {.Interval = 100}
 
     ''' <summary>
@@ -90,12 +93,32 @@ Friend Class Library
             Dim text As FieldInfo = box.GetType().GetField("msgbox_text", BindingFlags.Instance Or BindingFlags.NonPublic)
             If text IsNot Nothing Then
                 Messages.Add(CStr(text.GetValue(box)))
-                box.Close()
+                If Answers.Count > 0 Then box.DialogResult = Answers.Dequeue() Else box.Close()
+            ElseIf Answering.Contains(box) Then
+                Continue For
             ElseIf Dialogs.Count > 0 Then
-                Dialogs.Dequeue()(box)
+                ' Answered from the dialog's own loop, so this timer goes on answering the message
+                ' boxes that the answer opens.
+                Dim answer = Dialogs.Dequeue()
+                Answering.Add(box)
+                box.BeginInvoke(Sub()
+                                    answer(box)
+                                    Answering.Remove(box)
+                                End Sub)
             Else
                 box.Close()
             End If
+        Next
+    End Sub
+
+    ''' <summary>Presses the button of a dialog that shows this text.</summary>
+    Public Shared Sub Press(box As Control, text As String)
+        For Each child As Control In box.Controls
+            If TypeOf child Is Button AndAlso child.Text = text Then
+                DirectCast(child, Button).PerformClick()
+                Return
+            End If
+            Press(child, text)
         Next
     End Sub
 
