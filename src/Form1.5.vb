@@ -195,8 +195,7 @@ Partial Public Class Form1
                                 .Text = "Page Suivante >"
                                 .TextAlign = ContentAlignment.MiddleRight
                             End With
-                            Offset = Offset + 9
-                            AddHandler NextPageLink.LinkClicked, Sub(sender, e) SearchResult(MaxValue, Offset)
+                            AddHandler NextPageLink.LinkClicked, Sub(sender, e) SearchResult(MaxValue, Offset + 9)
                             PaneauRecherche.Controls.Add(NextPageLink)
                         End If
 
@@ -208,8 +207,7 @@ Partial Public Class Form1
                                 .Text = "< Page Précédente"
                                 .TextAlign = ContentAlignment.MiddleLeft
                             End With
-                            Offset = Offset - 9
-                            AddHandler PreviousPageLink.LinkClicked, Sub(sender, e) SearchResult(MaxValue, Offset)
+                            AddHandler PreviousPageLink.LinkClicked, Sub(sender, e) SearchResult(MaxValue, Offset - 9)
                             PaneauRecherche.Controls.Add(PreviousPageLink)
                         End If
 
@@ -412,8 +410,7 @@ Partial Public Class Form1
                                 .Text = "Page Suivante >"
                                 .TextAlign = ContentAlignment.MiddleRight
                             End With
-                            Offset = Offset + 9
-                            AddHandler NextPageLink.LinkClicked, Sub(sender, e) SearchResult(MaxValue, Offset)
+                            AddHandler NextPageLink.LinkClicked, Sub(sender, e) SearchResult(MaxValue, Offset + 9)
                             PaneauRecherche.Controls.Add(NextPageLink)
                         End If
 
@@ -425,8 +422,7 @@ Partial Public Class Form1
                                 .Text = "< Page Précédente"
                                 .TextAlign = ContentAlignment.MiddleLeft
                             End With
-                            Offset = Offset - 9
-                            AddHandler PreviousPageLink.LinkClicked, Sub(sender, e) SearchResult(MaxValue, Offset)
+                            AddHandler PreviousPageLink.LinkClicked, Sub(sender, e) SearchResult(MaxValue, Offset - 9)
                             PaneauRecherche.Controls.Add(PreviousPageLink)
                         End If
 
@@ -657,8 +653,7 @@ Partial Public Class Form1
                                 .Text = "Page Suivante >"
                                 .TextAlign = ContentAlignment.MiddleRight
                             End With
-                            Offset = Offset + 3
-                            AddHandler NextPageLink.LinkClicked, Sub(sender, e) SearchResult(MaxValue, Offset)
+                            AddHandler NextPageLink.LinkClicked, Sub(sender, e) SearchResult(MaxValue, Offset + 3)
                             PaneauRecherche.Controls.Add(NextPageLink)
                         End If
 
@@ -670,8 +665,7 @@ Partial Public Class Form1
                                 .Text = "< Page Précédente"
                                 .TextAlign = ContentAlignment.MiddleLeft
                             End With
-                            Offset = Offset - 3
-                            AddHandler PreviousPageLink.LinkClicked, Sub(sender, e) SearchResult(MaxValue, Offset)
+                            AddHandler PreviousPageLink.LinkClicked, Sub(sender, e) SearchResult(MaxValue, Offset - 3)
                             PaneauRecherche.Controls.Add(PreviousPageLink)
                         End If
 

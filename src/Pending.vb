@@ -1,14 +1,5 @@
 ' Empty members that the open issues fill; each one leaves this file when its issue writes it.
 Partial Public Class Form1
-    ' Search: the search screen, its full-text index and its result pages
-    Private Sub ChercherLivreToolStripMenuItem_Click(sender As Object, e As EventArgs)
-    End Sub
-    ' Search: the search screen, its full-text index and its result pages
-    Private Sub WrkDeployDoWork(sender As Object, e As ComponentModel.DoWorkEventArgs)
-    End Sub
-    ' Search: the search screen, its full-text index and its result pages
-    Private Sub WrkDeployCompleted(sender As Object, e As ComponentModel.RunWorkerCompletedEventArgs)
-    End Sub
     ' Stock-taking (Inventaire): initialise, correct, finalise
     Private Sub CorrectionInventaireToolStripMenuItem_Click(sender As Object, e As EventArgs)
     End Sub

@@ -1,0 +1,40 @@
+Partial Public Class Form1
+    Inherits Form
+
+#Region "Recherche"
+    ''' <summary>
+    ''' Opens the search screen and brings the full-text index up to date in the background;
+    ''' searching waits until it is built.
+    ''' </summary>
+    Private Sub ChercherLivreToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles ChercherLivreToolStripMenuItem.Click
+        TabLivre.Visible = False
+        PaneauPrincipal.Visible = False
+        PaneauAuteur.Visible = False
+        PaneauEmprunt.Visible = False
+        PaneauRecherche.Visible = True
+        PaneauInventaire.Visible = False
+        PaneauRetour.Visible = False
+        PaneauTableau.Visible = False
+        RadioSearchClick(If(AuthorSearch.Checked, AuthorSearch, If(BookSearch.Checked, BookSearch, UserSearch)), e)
+        If Not wrkDeploy.IsBusy Then
+            LoadingPic.Visible = True
+            SearchField.Enabled = False
+            SearchButton.Enabled = False
+            wrkDeploy.RunWorkerAsync()
+        End If
+    End Sub
+
+    Private Sub WrkDeployDoWork(sender As Object, e As ComponentModel.DoWorkEventArgs)
+        Biblio.FillVirtualTable("Auteur")
+        Biblio.FillVirtualTable("Livre")
+        Biblio.FillVirtualTable("Emprunteur")
+    End Sub
+
+    Private Sub WrkDeployCompleted(sender As Object, e As ComponentModel.RunWorkerCompletedEventArgs)
+        LoadingPic.Visible = False
+        SearchField.Enabled = True
+        SearchButton.Enabled = True
+    End Sub
+#End Region
+
+End Class
