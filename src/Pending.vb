@@ -5,12 +5,6 @@ Partial Public Class Form1
     End Sub
 End Class
 
-' Table views: books, authors, borrowers, Dewey table, borrower management
-Public Class MasterControl
-    Inherits DataGridView
-    Friend childView As detailControl
-End Class
-
 ' Stock-taking (Inventaire): initialise, correct, finalise
 Public Class InventoryStatusEmprunt
     Inherits Form
