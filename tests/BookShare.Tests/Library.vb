@@ -66,10 +66,15 @@ Friend Class Library
         Return rows
     End Function
 
-    ''' <summary>A private field of the form (a WithEvents one is stored as "_" and its name).</summary>
+    ''' <summary>A private field of the form or of its base classes (a WithEvents one is stored as "_" and its name).</summary>
     Public Shared Function Field(Of T)(target As Object, name As String) As T
         Dim flags = BindingFlags.Instance Or BindingFlags.NonPublic Or BindingFlags.Public
-        Dim info = If(target.GetType().GetField(name, flags), target.GetType().GetField("_" & name, flags))
+        Dim type = target.GetType()
+        Dim info = If(type.GetField(name, flags), type.GetField("_" & name, flags))
+        Do While info Is Nothing
+            type = type.BaseType
+            info = type.GetField(name, flags)
+        Loop
         Return CType(info.GetValue(target), T)
     End Function
 
