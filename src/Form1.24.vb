@@ -135,15 +135,7 @@ Partial Public Class Form1
     End Sub
 
     Private Sub RemiseEnStockDesLivresRetournésToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles RemiseEnStockDesLivresRetournésToolStripMenuItem.Click
-        PaneauInventaire.Controls.Clear()
-        TabLivre.Visible = False
-        PaneauPrincipal.Visible = False
-        PaneauAuteur.Visible = False
-        PaneauEmprunt.Visible = False
-        PaneauRecherche.Visible = False
-        PaneauInventaire.Visible = True
-        PaneauRetour.Visible = False
-        PaneauTableau.Visible = False
+        ShowInventaire("Remise")
         AddRemiseEnStock()
     End Sub
 
