@@ -3,17 +3,19 @@ Partial Public Class Form1
 
 #Region "Livres et Auteurs"
     ''' <summary>
+    ''' Shows one screen, the book tabs or one of the panels, and hides the others.
+    ''' </summary>
+    Private Sub ShowScreen(Screen As Control)
+        For Each Shown As Control In {TabLivre, PaneauPrincipal, PaneauAuteur, PaneauEmprunt, PaneauRecherche, PaneauInventaire, PaneauRetour, PaneauTableau}
+            Shown.Visible = Shown Is Screen
+        Next
+    End Sub
+
+    ''' <summary>
     ''' Opens the book tabs empty and writable for a new book; SubmitBook then adds it.
     ''' </summary>
     Private Sub NouveauLivreToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles NouveauLivreToolStripMenuItem.Click
-        TabLivre.Visible = True
-        PaneauPrincipal.Visible = False
-        PaneauAuteur.Visible = False
-        PaneauEmprunt.Visible = False
-        PaneauRecherche.Visible = False
-        PaneauInventaire.Visible = False
-        PaneauRetour.Visible = False
-        PaneauTableau.Visible = False
+        ShowScreen(TabLivre)
         TabLivre.SelectedIndex = 0
 
         ' Tag 0 marks a new book before the lists reload, so the author list shows every book.
@@ -90,14 +92,7 @@ Partial Public Class Form1
     ''' </summary>
     Private Sub NouvelAuteurToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles NouvelAuteurToolStripMenuItem.Click
         FromBook = sender Is NewAuthor
-        TabLivre.Visible = False
-        PaneauPrincipal.Visible = False
-        PaneauAuteur.Visible = True
-        PaneauEmprunt.Visible = False
-        PaneauRecherche.Visible = False
-        PaneauInventaire.Visible = False
-        PaneauRetour.Visible = False
-        PaneauTableau.Visible = False
+        ShowScreen(PaneauAuteur)
 
         AuthorNameValue.Tag = 0
         For Each Field As TextBox In {AuthorNameValue, AuthorBirthDayValue, AuthorBirthMonthValue, AuthorBirthYearValue, AuthorBirthPlaceValue, AuthorDeathDayValue, AuthorDeathMonthValue, AuthorDeathYearValue, AuthorDeathPlaceValue, AuthorNationalityValue, AuthorWikiValue}

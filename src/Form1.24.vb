@@ -33,14 +33,7 @@ Partial Public Class Form1
             Exit Sub
         End If
 
-        TabLivre.Visible = False
-        PaneauPrincipal.Visible = False
-        PaneauAuteur.Visible = False
-        PaneauEmprunt.Visible = True
-        PaneauRecherche.Visible = False
-        PaneauInventaire.Visible = False
-        PaneauRetour.Visible = False
-        PaneauTableau.Visible = False
+        ShowScreen(PaneauEmprunt)
 
         BorrowedBookTitleValue.Tag = ID
         BorrowedBookTitleValue.Text = Book("BookTitle").ToString
@@ -109,14 +102,7 @@ Partial Public Class Form1
     End Sub
 
     Private Sub RendreUnLivreToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles RendreUnLivreToolStripMenuItem.Click
-        TabLivre.Visible = False
-        PaneauPrincipal.Visible = False
-        PaneauAuteur.Visible = False
-        PaneauEmprunt.Visible = False
-        PaneauRecherche.Visible = False
-        PaneauInventaire.Visible = False
-        PaneauRetour.Visible = True
-        PaneauTableau.Visible = False
+        ShowScreen(PaneauRetour)
         RefreshReturn()
     End Sub
 

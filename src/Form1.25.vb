@@ -7,14 +7,7 @@ Partial Public Class Form1
     ''' searching waits until it is built.
     ''' </summary>
     Private Sub ChercherLivreToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles ChercherLivreToolStripMenuItem.Click
-        TabLivre.Visible = False
-        PaneauPrincipal.Visible = False
-        PaneauAuteur.Visible = False
-        PaneauEmprunt.Visible = False
-        PaneauRecherche.Visible = True
-        PaneauInventaire.Visible = False
-        PaneauRetour.Visible = False
-        PaneauTableau.Visible = False
+        ShowScreen(PaneauRecherche)
         RadioSearchClick(If(AuthorSearch.Checked, AuthorSearch, If(BookSearch.Checked, BookSearch, UserSearch)), e)
         If Not wrkDeploy.IsBusy Then
             LoadingPic.Visible = True

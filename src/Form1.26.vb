@@ -6,14 +6,7 @@ Partial Public Class Form1
     ''' Shows PaneauTableau alone and empty; Tag names the view that PaneauTableauLayout lays out.
     ''' </summary>
     Private Sub ShowTableau(View As String)
-        TabLivre.Visible = False
-        PaneauPrincipal.Visible = False
-        PaneauAuteur.Visible = False
-        PaneauEmprunt.Visible = False
-        PaneauRecherche.Visible = False
-        PaneauInventaire.Visible = False
-        PaneauRetour.Visible = False
-        PaneauTableau.Visible = True
+        ShowScreen(PaneauTableau)
         ' No view is laid out while the old one is half removed.
         PaneauTableau.Tag = Nothing
         PaneauTableau.Controls.Clear()

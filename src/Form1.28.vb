@@ -7,14 +7,7 @@ Partial Public Class Form1
     ''' PaneauInventaireLayout lays out.
     ''' </summary>
     Private Sub ShowInventaire(Screen As String)
-        TabLivre.Visible = False
-        PaneauPrincipal.Visible = False
-        PaneauAuteur.Visible = False
-        PaneauEmprunt.Visible = False
-        PaneauRecherche.Visible = False
-        PaneauInventaire.Visible = True
-        PaneauRetour.Visible = False
-        PaneauTableau.Visible = False
+        ShowScreen(PaneauInventaire)
         PaneauInventaire.Enabled = True
         ' No screen is laid out while the old one is half removed.
         PaneauInventaire.Tag = Nothing
