@@ -747,7 +747,7 @@ Public Class Biblio
                     ' The file is renamed only when it is not already in the target form, so
                     ' saving an author again leaves the file where it is.
                     If PicFile <> Split(UserSettings.Database_User, ".")(0) & "_Author_" & ID & "." & Split(PicFile, ".")(Split(PicFile, ".").Length - 1) Then
-                        My.Computer.FileSystem.RenameFile(AuthorDir & "\" & PicFile, Split(UserSettings.Database_User, ".")(0) & "_Author_" & ID & "." & Split(PicFile, ".")(Split(PicFile, ".").Length - 1))
+                        My.Computer.FileSystem.MoveFile(AuthorDir & "\" & PicFile, AuthorDir & "\" & Split(UserSettings.Database_User, ".")(0) & "_Author_" & ID & "." & Split(PicFile, ".")(Split(PicFile, ".").Length - 1), True)
                         PicFile = Split(UserSettings.Database_User, ".")(0) & "_Author_" & ID & "." & Split(PicFile, ".")(Split(PicFile, ".").Length - 1)
                     End If
                 End If
@@ -1047,7 +1047,7 @@ TARDIS:
                     ' and "cover.png" give "Library_Book_7.png". A file already named that way is
                     ' not touched.
                     If PicFile <> Split(UserSettings.Database_User, ".")(0) & "_Book_" & ID & "." & Split(PicFile, ".")(Split(PicFile, ".").Length - 1) Then
-                        My.Computer.FileSystem.RenameFile(CoverDir & "\" & PicFile, Split(UserSettings.Database_User, ".")(0) & "_Book_" & ID & "." & Split(PicFile, ".")(Split(PicFile, ".").Length - 1))
+                        My.Computer.FileSystem.MoveFile(CoverDir & "\" & PicFile, CoverDir & "\" & Split(UserSettings.Database_User, ".")(0) & "_Book_" & ID & "." & Split(PicFile, ".")(Split(PicFile, ".").Length - 1), True)
                         PicFile = Split(UserSettings.Database_User, ".")(0) & "_Book_" & ID & "." & Split(PicFile, ".")(Split(PicFile, ".").Length - 1)
                     End If
                 End If

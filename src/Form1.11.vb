@@ -62,7 +62,7 @@ Partial Public Class Form1
                                                                 & " LEFT JOIN Fond ON Book.BookFondID = Fond.FondID" _
                                                                 & " LEFT JOIN State ON Book.BookStateID = State.StateID" _
                                                                 & " LEFT JOIN (SELECT Moves.BookID AS BookID, Count(*) AS Emprunt FROM Moves WHERE Moves.StatusID = 4" _
-                                                                & " AND datetime(Moves.MoveDate) BETWEEN datetime('now', '-1 year', 'localtime') AND datetime('now', 'localtime')) Stats ON Book.BookID = Stats.BookID" _
+                                                                & " AND datetime(Moves.MoveDate) BETWEEN datetime('now', '-1 year', 'localtime') AND datetime('now', 'localtime') GROUP BY Moves.BookID) Stats ON Book.BookID = Stats.BookID" _
                                                                 & " WHERE Book.BookFondID = '" & Replace(CStr(combo.SelectedValue), "'", "''") & "';")
                                 ' Rebinding to a new view drops any sort order the user set on the
                                 ' previous view.
@@ -97,7 +97,7 @@ Partial Public Class Form1
                                                                 & " LEFT JOIN Fond ON Book.BookFondID = Fond.FondID" _
                                                                 & " LEFT JOIN State ON Book.BookStateID = State.StateID" _
                                                                 & " LEFT JOIN (SELECT Moves.BookID AS BookID, Count(*) AS Emprunt FROM Moves WHERE Moves.StatusID = 4" _
-                                                                & " AND datetime(Moves.MoveDate) BETWEEN datetime('now', '-1 year', 'localtime') AND datetime('now', 'localtime')) Stats ON Book.BookID = Stats.BookID;")
+                                                                & " AND datetime(Moves.MoveDate) BETWEEN datetime('now', '-1 year', 'localtime') AND datetime('now', 'localtime') GROUP BY Moves.BookID) Stats ON Book.BookID = Stats.BookID;")
                         BookGrid.DataSource = BookData.Tables(0).DefaultView
                         BookGrid.ClearSelection()
                         ' The combo keeps its selected value while disabled. Checking the box
@@ -137,7 +137,7 @@ Partial Public Class Form1
                                                                 & " LEFT JOIN Fond ON Book.BookFondID = Fond.FondID" _
                                                                 & " LEFT JOIN State ON Book.BookStateID = State.StateID" _
                                                                 & " LEFT JOIN (SELECT Moves.BookID AS BookID, Count(*) AS Emprunt FROM Moves WHERE Moves.StatusID = 4" _
-                                                                & " AND datetime(Moves.MoveDate) BETWEEN datetime('now', '-1 year', 'localtime') AND datetime('now', 'localtime')) Stats ON Book.BookID = Stats.BookID" _
+                                                                & " AND datetime(Moves.MoveDate) BETWEEN datetime('now', '-1 year', 'localtime') AND datetime('now', 'localtime') GROUP BY Moves.BookID) Stats ON Book.BookID = Stats.BookID" _
                                                                 & " WHERE Moves.StatusID = '" & Replace(CStr(combo.SelectedValue), "'", "''") & "';")
                                 BookGrid.DataSource = BookData.Tables(0).DefaultView
                                 BookGrid.ClearSelection()
@@ -167,7 +167,7 @@ Partial Public Class Form1
                                                                 & " LEFT JOIN Fond ON Book.BookFondID = Fond.FondID" _
                                                                 & " LEFT JOIN State ON Book.BookStateID = State.StateID" _
                                                                 & " LEFT JOIN (SELECT Moves.BookID AS BookID, Count(*) AS Emprunt FROM Moves WHERE Moves.StatusID = 4" _
-                                                                & " AND datetime(Moves.MoveDate) BETWEEN datetime('now', '-1 year', 'localtime') AND datetime('now', 'localtime')) Stats ON Book.BookID = Stats.BookID;")
+                                                                & " AND datetime(Moves.MoveDate) BETWEEN datetime('now', '-1 year', 'localtime') AND datetime('now', 'localtime') GROUP BY Moves.BookID) Stats ON Book.BookID = Stats.BookID;")
                         BookGrid.DataSource = BookData.Tables(0).DefaultView
                         BookGrid.ClearSelection()
                         combo.Enabled = False
@@ -215,7 +215,7 @@ Partial Public Class Form1
                                                                 & " LEFT JOIN Fond ON Book.BookFondID = Fond.FondID" _
                                                                 & " LEFT JOIN State ON Book.BookStateID = State.StateID" _
                                                                 & " LEFT JOIN (SELECT Moves.BookID AS BookID, Count(*) AS Emprunt FROM Moves WHERE Moves.StatusID = 4" _
-                                                                & " AND datetime(Moves.MoveDate) BETWEEN datetime('now', '-1 year', 'localtime') AND datetime('now', 'localtime')) Stats ON Book.BookID = Stats.BookID" _
+                                                                & " AND datetime(Moves.MoveDate) BETWEEN datetime('now', '-1 year', 'localtime') AND datetime('now', 'localtime') GROUP BY Moves.BookID) Stats ON Book.BookID = Stats.BookID" _
                                                                 & " WHERE Book.BookFondID = '" & Replace(CStr(combo.SelectedValue), "'", "''") & "';")
                             BookGrid.DataSource = BookData.Tables(0).DefaultView
                             BookGrid.ClearSelection()
@@ -243,7 +243,7 @@ Partial Public Class Form1
                                                                 & " LEFT JOIN Fond ON Book.BookFondID = Fond.FondID" _
                                                                 & " LEFT JOIN State ON Book.BookStateID = State.StateID" _
                                                                 & " LEFT JOIN (SELECT Moves.BookID AS BookID, Count(*) AS Emprunt FROM Moves WHERE Moves.StatusID = 4" _
-                                                                & " AND datetime(Moves.MoveDate) BETWEEN datetime('now', '-1 year', 'localtime') AND datetime('now', 'localtime')) Stats ON Book.BookID = Stats.BookID" _
+                                                                & " AND datetime(Moves.MoveDate) BETWEEN datetime('now', '-1 year', 'localtime') AND datetime('now', 'localtime') GROUP BY Moves.BookID) Stats ON Book.BookID = Stats.BookID" _
                                                                 & " WHERE Moves.StatusID = '" & Replace(CStr(combo.SelectedValue), "'", "''") & "';")
 
                             BookGrid.DataSource = BookData.Tables(0).DefaultView

@@ -46,9 +46,10 @@ Partial Public Class Form1
         BorrowedBookStateDetailValue.Text = Book("BookStateDetail").ToString
         BorrowedBookRefValue.Text = Book("BookReference").ToString
 
-        BookData = Biblio.BookFillDataset("SELECT EmprunteurID, COALESCE(NULLIF(Name || ' ' || FirstName, ' '), Pseudo) AS EmprunteurData, Pseudo AS EmprunteurPseudo FROM Emprunteur WHERE EmprunteurID > 2 AND Active = 1 ORDER BY EmprunteurData;")
-        BorrowerValue.DataSource = BookData.Tables(0)
-        BorrowerPseudoValue.DataSource = BookData.Tables(0).Copy
+        ' Binding runs BorrowerChange, which fills BookData again: the list is kept apart.
+        Dim Borrowers As DataTable = Biblio.BookFillDataset("SELECT EmprunteurID, COALESCE(NULLIF(Name || ' ' || FirstName, ' '), Pseudo) AS EmprunteurData, Pseudo AS EmprunteurPseudo FROM Emprunteur WHERE EmprunteurID > 2 AND Active = 1 ORDER BY EmprunteurData;").Tables(0)
+        BorrowerValue.DataSource = Borrowers
+        BorrowerPseudoValue.DataSource = Borrowers.Copy
         For Each Borrower As ComboBox In {BorrowerValue, BorrowerPseudoValue}
             Borrower.SelectedIndex = -1
             Borrower.Text = "Choisir ou Trouver un Emprunteur"

@@ -91,7 +91,8 @@ Partial Public Class Form1
         Dim DeweyGrid As New DataGridView With {.Name = "DeweyGrid", .Dock = DockStyle.Fill, .RowHeadersVisible = True, .AllowUserToAddRows = False, .AllowUserToDeleteRows = False}
         Dim AddDewey As New Button With {.Name = "AddDewey", .Text = "AJOUTER UNE COTATION", .Dock = DockStyle.Top, .UseVisualStyleBackColor = True, .FlatStyle = FlatStyle.System}
         applyGridTheme(DeweyGrid)
-        AddHandler DeweyGrid.CellEndEdit, AddressOf CheckChanges
+        ' CheckChanges saves or rolls back the bound table, so it runs once Mono's grid has moved on.
+        AddHandler DeweyGrid.CellEndEdit, Sub(Grid As Object, Cell As DataGridViewCellEventArgs) DeweyGrid.BeginInvoke(New MethodInvoker(Sub() CheckChanges(Grid, Cell)))
         AddHandler DeweyGrid.KeyDown, AddressOf DeweyGridKeyDown
         AddHandler DeweyGrid.DataError, AddressOf CheckErrors
         AddHandler DeweyGrid.Resize, AddressOf DeweyGridResize

@@ -140,9 +140,12 @@ Partial Public Class Form1
         Dim FinaResult3 As String = ""
         Dim FinaResult4 As String = ""
         Dim FinaResult5 As Boolean = True
+        ' The line number of each ticked row, in the order of IsWorking.
+        Dim Lignes As New List(Of Object)
 
         For Each row As DataGridViewRow In InventoryChangeGridView.Rows
             If row.Cells(0).Value = True Then
+                Lignes.Add(row.Cells(1).Value)
                 If row.Cells("Element à modifier").Value = "Status" Then
                     Dim newvalue = row.Cells("Nouvelle Valeur").Value
                     If newvalue = "Emprunté" Then
@@ -206,7 +209,7 @@ Partial Public Class Form1
         For I = 1 To Nbligne
             If Not IsWorking.Item(I - 1) Then
                 FinaResult5 = False
-                FinaResult4 = FinaResult4 & "Ligne " & InventoryChangeGridView.Rows(I - 1).Cells(1).Value & " , "
+                FinaResult4 = FinaResult4 & "Ligne " & Lignes(I - 1) & " , "
             End If
         Next
         ' Drops the last two characters of the final " , ". For example, "Ligne 3 , Ligne 5 , "
@@ -329,12 +332,14 @@ Partial Public Class Form1
                         AuthorDeathPlaceValue.Text = ""
                         AuthorNationalityValue.Text = ""
                         AuthorWikiValue.Text = ""
+                        AuthorPic.ImageLocation = ""
                         AuthorPic.Image = My.Resources.emptyauthor
                         RefreshTree()
                         MsgBox("Auteur Edité avec succès")
-                        ' A successful edit switches the button back to Add mode.
+                        ' A successful edit switches the card back to Add mode, for a new author.
                         ButtonAuthor.Text = "ENREGISTRER"
                         ButtonAuthor.Tag = "Add"
+                        AuthorNameValue.Tag = 0
                         EditReady = False
                     End If
                 End If

@@ -435,7 +435,8 @@ Partial Public Class Form1
         BookCotationValue.Text = BookData.Tables(0).Rows(0).Item("BookCotation").ToString
         BookStateValue.SelectedValue = BookData.Tables(0).Rows(0).Item("BookStateID")
         BookStateDetailValue.Text = BookData.Tables(0).Rows(0).Item("BookStateDetail").ToString
-        BookFondValue.SelectedValue = BookData.Tables(0).Rows(0).Item("BookFondID")
+        ' BookFondID is stored as text and the list's FondID values are numbers.
+        BookFondValue.SelectedValue = CLng(Val(BookData.Tables(0).Rows(0).Item("BookFondID").ToString))
         BookTagValue.Text = BookData.Tables(0).Rows(0).Item("BookTags").ToString
         BookChildTagValue.Text = BookData.Tables(0).Rows(0).Item("BookChildTags").ToString
         If String.IsNullOrEmpty(BookData.Tables(0).Rows(0).Item("BookCover").ToString) Then

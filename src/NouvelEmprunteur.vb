@@ -42,6 +42,8 @@ Public Class NouvelEmprunteur
         For Each Row As DataRow In Form1.Biblio.BookFillDataset("SELECT RoleID, RoleName FROM Role ORDER BY RoleName;").Tables(0).Rows
             RoleValue.Items.Add(New Role(Row("RoleID"), Row("RoleName").ToString))
         Next
+        ' The first role is chosen, as in a list bound to the Role table.
+        If RoleValue.Items.Count > 0 Then RoleValue.SelectedIndex = 0
     End Sub
 
     Private Sub SaveButton_Click(sender As Object, e As EventArgs) Handles SaveButton.Click

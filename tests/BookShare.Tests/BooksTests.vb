@@ -66,26 +66,72 @@ Public Class BooksTests
         End Using
     End Sub
 
+    ''' <summary>A picture of its own, put where the picture menu copies the picked file.</summary>
+    Friend Shared Function NewPicture(folder As String, name As String, width As Integer) As Byte()
+        Using picture As New Drawing.Bitmap(width, 2)
+            picture.Save(Path.Combine(folder, name), Drawing.Imaging.ImageFormat.Png)
+        End Using
+        Return File.ReadAllBytes(Path.Combine(folder, name))
+    End Function
+
     <Fact>
     Public Sub EditUnlocksTheBookThenSavesIt()
         Using books As New Library
             Dim form = books.Start()
+            Dim covers = Path.Combine(books.Home, "BookShare", "covers")
             AddAuthor(form, "Victor Hugo")
-            AddBook(form, "Les Miserables", "Victor Hugo")
+            NewPicture(covers, "BookShare_Book_0.png", 3)
+            AddBook(form, "Les Miserables", "Victor Hugo", covers & "\BookShare_Book_0.png")
             Library.Call(form, "ShowBook", 1)
             Dim title = Library.Field(Of TextBox)(form, "BookTitreValue")
             Assert.True(title.ReadOnly)
             Assert.Equal("1", Library.Field(Of TextBox)(form, "BookTomeValue").Text)
+            Assert.Equal("Aucun Fond", Library.Field(Of ComboBox)(form, "BookFondValue").Text)
 
             Library.Click(form, "SubmitBook")
             Assert.False(title.ReadOnly)
             title.Text = "Les Misérables"
+            ' A new cover picked while editing replaces the book's cover.
+            Dim cover = NewPicture(covers, "BookShare_Book_0.png", 5)
+            Library.Field(Of PictureBox)(form, "BookCover").ImageLocation = covers & "\BookShare_Book_0.png"
             Library.Click(form, "SubmitBook2")
 
-            Assert.Equal("Les Misérables", books.Query("SELECT BookTitle FROM Book").Single()(0))
+            Assert.Equal(New Object() {"Les Misérables", "BookShare_Book_1.png", "1"}, books.Query("SELECT BookTitle, BookCover, BookFondID FROM Book").Single())
+            Assert.Equal(cover, File.ReadAllBytes(Path.Combine(covers, "BookShare_Book_1.png")))
+            Application.DoEvents()
+            Assert.Equal(5, Library.Field(Of PictureBox)(form, "BookCover").Image.Width)
+            Assert.Equal("Aucun Fond", Library.Field(Of ComboBox)(form, "BookFondValue").Text)
             Assert.Equal(1L, books.Query("SELECT COUNT(*) FROM Book").Single()(0))
             Assert.True(title.ReadOnly)
             Assert.Equal("EDITER", Library.Field(Of Button)(form, "SubmitBook").Text)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub EditSavesTheAuthorWithItsNewPhotoAndTheNextAuthorIsANewOne()
+        Using books As New Library
+            Dim form = books.Start()
+            Dim photos = Path.Combine(books.Home, "BookShare", "auteurs")
+            Dim name = Library.Field(Of TextBox)(form, "AuthorNameValue")
+            Dim pic = Library.Field(Of PictureBox)(form, "AuthorPic")
+            Library.Click(form, "NouvelAuteurToolStripMenuItem")
+            name.Text = "Victor Hugo"
+            NewPicture(photos, "BookShare_Author_0.png", 3)
+            pic.ImageLocation = photos & "\BookShare_Author_0.png"
+            Library.Click(form, "ButtonAuthor")
+
+            Library.Call(form, "ShowAuthor", 1)
+            Library.Click(form, "ButtonAuthor")
+            name.Text = "Victor Marie Hugo"
+            Dim photo = NewPicture(photos, "BookShare_Author_0.png", 5)
+            pic.ImageLocation = photos & "\BookShare_Author_0.png"
+            Library.Click(form, "ButtonAuthor")
+            Assert.Equal("Auteur Edité avec succès", books.Messages.Last())
+
+            name.Text = "Emile Zola"
+            Library.Click(form, "ButtonAuthor")
+            Assert.Equal({New Object() {1L, "Victor Marie Hugo", "BookShare_Author_1.png"}, New Object() {2L, "Emile Zola", ""}}, books.Query("SELECT AuthorID, AuthorName, AuthorPic FROM Author WHERE AuthorID > 0 ORDER BY AuthorID"))
+            Assert.Equal(photo, File.ReadAllBytes(Path.Combine(photos, "BookShare_Author_1.png")))
         End Using
     End Sub
 

@@ -94,6 +94,15 @@ Public Class InventoryTests
             Library.Click(form, "FinaliserInventaireToolStripMenuItem")
             Dim grid = Library.Field(Of DataGridView)(form, "InventoryChangeGridView")
             Assert.Equal(3, grid.Rows.Count)
+            ' Lines 2 and 3 ticked, and no borrower given for line 2: the message names line 2 alone.
+            grid.Rows(1).Cells(0).Value = True
+            grid.Rows(2).Cells(0).Value = True
+            books.Dialogs.Enqueue(Sub(dialog) Library.Press(dialog, "Annuler"))
+            books.Dialogs.Enqueue(Sub(dialog) Library.Press(dialog, "Non"))
+            Library.Press(Screen(form), "FINALISER L'INVENTAIRE")
+            Assert.Contains("Ligne 2 ", books.Messages.Last())
+            Assert.DoesNotContain("Ligne 3", books.Messages.Last())
+
             For Each row As DataGridViewRow In grid.Rows
                 row.Cells(0).Value = True
             Next

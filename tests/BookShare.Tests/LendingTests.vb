@@ -30,8 +30,6 @@ Public Class LendingTests
                                       fields(1).Text = "Martin"
                                       fields(2).Text = "Léa"
                                       fields(3).Text = "10"
-                                      Dim role = dialog.Controls.OfType(Of ComboBox)().Last()
-                                      role.SelectedIndex = 0
                                       Library.Press(dialog, "ENREGISTRER")
                                   End Sub)
             Library.Click(form, "NouvelEmprunteurToolStripMenuItem")
@@ -70,6 +68,21 @@ Public Class LendingTests
             Assert.Equal(New Object() {4L, 3L}, LastMove(books))
             Assert.True(Library.Field(Of Panel)(form, "PaneauPrincipal").Visible)
             Assert.StartsWith("--> 1 Livre avec le status : Emprunté", Library.Field(Of Label)(form, "InfoBorrowLabel").Text)
+
+            ' A second loan in the same session, from the menu, to a borrower chosen by name.
+            BooksTests.AddBook(form, "Quatrevingt-treize", "Victor Hugo")
+            form.Biblio.AddEmprunteur("lmartin", "Martin", "Léa", 10, "Féminin", "1", "CM1")
+            books.Dialogs.Enqueue(Sub(box)
+                                      box.Controls.OfType(Of TextBox)().Single().Text = "2"
+                                      Library.Press(box, "OK")
+                                  End Sub)
+            Library.Click(form, "EmprunterUnLivreToolStripMenuItem")
+            borrower.SelectedIndex = 1
+            Assert.Equal("lmartin", Library.Field(Of ComboBox)(form, "BorrowerPseudoValue").Text)
+            Assert.Equal("10", Library.Field(Of TextBox)(form, "BorrowerAgeValue").Text)
+            books.Answers.Enqueue(DialogResult.Yes)
+            Library.Click(form, "BorrowButton")
+            Assert.Equal(New Object() {4L, 4L}, LastMove(books))
         End Using
     End Sub
 

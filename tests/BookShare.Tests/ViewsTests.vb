@@ -28,6 +28,8 @@ Public Class ViewsTests
             Dim bookGrid = Library.Field(Of DataGridView)(form, "BookGrid")
             Assert.Equal(3, bookGrid.Rows.Count)
             Assert.Equal(16, bookGrid.Columns.Count)
+            Dim loans = Function() bookGrid.Rows.Cast(Of DataGridViewRow)().Select(Function(r) r.Cells("Emprunt 12 mois").Value).ToList()
+            Assert.Equal(New Object() {DBNull.Value, 1L, 1L}, loans())
 
             Dim panel = Library.Field(Of Panel)(form, "PaneauTableau")
             Dim statusFilter = DirectCast(panel.Controls("StatusFilter"), ComboBox)
@@ -35,6 +37,7 @@ Public Class ViewsTests
             DirectCast(panel.Controls("StatusFilterCheck"), CheckBox).Checked = True
             statusFilter.SelectedValue = 4L
             Assert.Equal({"Nana"}, bookGrid.Rows.Cast(Of DataGridViewRow)().Select(Function(r) r.Cells("Titre").Value))
+            Assert.Equal(New Object() {1L}, loans())
             DirectCast(panel.Controls("StatusFilterCheck"), CheckBox).Checked = False
             DirectCast(panel.Controls("FondFilterCheck"), CheckBox).Checked = True
             DirectCast(panel.Controls("FondFilter"), ComboBox).SelectedValue = 2L
@@ -111,25 +114,27 @@ Public Class ViewsTests
             Library.Click(form, "TableDeweyToolStripMenuItem")
             Dim panel = Library.Field(Of Panel)(form, "PaneauTableau")
             Dim dewey = DirectCast(panel.Controls("DeweyGrid"), DataGridView)
-            Dim edit = Sub(row As Integer, column As Integer, text As String)
+            ' The edit is left with Enter or Tab, as the user does.
+            Dim edit = Sub(row As Integer, column As Integer, text As String, key As Keys)
                            dewey.CurrentCell = dewey.Rows(row).Cells(column)
                            dewey.BeginEdit(True)
                            dewey.EditingControl.Text = text
-                           dewey.EndEdit()
+                           Library.Call(dewey, "ProcessDialogKey", key)
+                           Application.DoEvents()
                        End Sub
             Dim value = Function(sql As String) books.Query(sql).Select(Function(r) r(0)).ToList()
 
-            edit(1, 1, "011")
+            edit(1, 1, "011", Keys.Enter)
             Assert.StartsWith("Les Valeurs par défaut de la colonne Value ne peuvent être modifiées.", books.Messages.Last())
             Assert.Equal({"010"}, value("SELECT Value FROM Dewey WHERE DeweyID = 2"))
-            edit(1, 2, "Bibliographies et catalogues")
+            edit(1, 2, "Bibliographies et catalogues", Keys.Enter)
             Assert.Equal({"Bibliographies et catalogues"}, value("SELECT Definition FROM Dewey WHERE DeweyID = 2"))
 
             Library.Press(panel, "AJOUTER UNE COTATION")
-            edit(dewey.Rows.Count - 1, 1, "12")
+            edit(dewey.Rows.Count - 1, 1, "12", Keys.Tab)
             Assert.StartsWith("Format de la valeur pour la colonne Value erroné.", books.Messages.Last())
             Library.Press(panel, "AJOUTER UNE COTATION")
-            edit(dewey.Rows.Count - 1, 1, "123.456")
+            edit(dewey.Rows.Count - 1, 1, "123.456", Keys.Tab)
             Assert.Equal({"123.456"}, value("SELECT Value FROM Dewey WHERE DeweyID > 107"))
 
             Dim delete = Sub(row As Integer)
