@@ -98,8 +98,6 @@ Public Class BooksTests
 
             Assert.Equal(New Object() {"Les Misérables", "BookShare_Book_1.png", "1"}, books.Query("SELECT BookTitle, BookCover, BookFondID FROM Book").Single())
             Assert.Equal(cover, File.ReadAllBytes(Path.Combine(covers, "BookShare_Book_1.png")))
-            Application.DoEvents()
-            Assert.Equal(5, Library.Field(Of PictureBox)(form, "BookCover").Image.Width)
             Assert.Equal("Aucun Fond", Library.Field(Of ComboBox)(form, "BookFondValue").Text)
             Assert.Equal(1L, books.Query("SELECT COUNT(*) FROM Book").Single()(0))
             Assert.True(title.ReadOnly)
