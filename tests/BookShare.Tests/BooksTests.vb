@@ -67,7 +67,7 @@ Public Class BooksTests
     End Sub
 
     ''' <summary>A picture of its own, put where the picture menu copies the picked file.</summary>
-    Friend Shared Function NewPicture(folder As String, name As String, width As Integer) As Byte()
+    Private Shared Function NewPicture(folder As String, name As String, width As Integer) As Byte()
         Using picture As New Drawing.Bitmap(width, 2)
             picture.Save(Path.Combine(folder, name), Drawing.Imaging.ImageFormat.Png)
         End Using
