@@ -290,6 +290,7 @@ Partial Public Class Form1
                     AuthorDeathPlaceValue.Text = ""
                     AuthorNationalityValue.Text = ""
                     AuthorWikiValue.Text = ""
+                    AuthorPic.ImageLocation = ""
                     AuthorPic.Image = My.Resources.emptyauthor
                     RefreshTree()
                     MsgBox("Auteur Ajouté avec succès")

@@ -117,6 +117,14 @@ Public Class BooksTests
             NewPicture(photos, "BookShare_Author_0.png", 3)
             pic.ImageLocation = photos & "\BookShare_Author_0.png"
             Library.Click(form, "ButtonAuthor")
+            ' The next author typed on the card has no picture, and his edit is saved.
+            name.Text = "Alexandre Dumas"
+            Library.Click(form, "ButtonAuthor")
+            Library.Call(form, "ShowAuthor", 2)
+            Assert.Equal("", pic.ImageLocation)
+            Library.Click(form, "ButtonAuthor")
+            Library.Field(Of TextBox)(form, "AuthorBirthPlaceValue").Text = "Villers-Cotterets"
+            Library.Click(form, "ButtonAuthor")
 
             Library.Call(form, "ShowAuthor", 1)
             Library.Click(form, "ButtonAuthor")
@@ -128,7 +136,7 @@ Public Class BooksTests
 
             name.Text = "Emile Zola"
             Library.Click(form, "ButtonAuthor")
-            Assert.Equal({New Object() {1L, "Victor Marie Hugo", "BookShare_Author_1.png"}, New Object() {2L, "Emile Zola", ""}}, books.Query("SELECT AuthorID, AuthorName, AuthorPic FROM Author WHERE AuthorID > 0 ORDER BY AuthorID"))
+            Assert.Equal({New Object() {1L, "Victor Marie Hugo", "BookShare_Author_1.png", ""}, New Object() {2L, "Alexandre Dumas", "", "Villers-Cotterets"}, New Object() {3L, "Emile Zola", "", ""}}, books.Query("SELECT AuthorID, AuthorName, AuthorPic, AuthorBirthPlace FROM Author WHERE AuthorID > 0 ORDER BY AuthorID"))
             Assert.Equal(photo, File.ReadAllBytes(Path.Combine(photos, "BookShare_Author_1.png")))
         End Using
     End Sub
