@@ -1005,6 +1005,8 @@ TARDIS:
                 cmd3.ExecuteNonQuery()
             Catch ex As Exception
                 MsgBox(ex.Message.ToString)
+                Con.Close()
+                Return False
             End Try
 
             Try
@@ -1086,6 +1088,8 @@ TARDIS:
                 cmd3.ExecuteNonQuery()
             Catch ex As Exception
                 MsgBox(ex.Message.ToString)
+                Con.Close()
+                Return False
             End Try
         End If
         Con.Close()
@@ -1129,7 +1133,7 @@ TARDIS:
             MsgBox("Erreur d'insertion dans la base de données" & vbNewLine & ex.Message)
             Return False
         Finally
-            ReaderSql.Close()
+            If ReaderSql IsNot Nothing Then ReaderSql.Close()
             Con.Close()
         End Try
         If NomTrouve = True Or PseudoTrouve = True Then
@@ -1201,6 +1205,7 @@ TARDIS:
             cmd.ExecuteNonQuery()
         Catch ex As Exception
             MsgBox("Il y a eu un problème dans la base de données pour valider le retour." & vbNewLine & ex.Message.ToString)
+            Con.Close()
             Return False
         End Try
 
@@ -1240,6 +1245,7 @@ TARDIS:
             cmd.ExecuteNonQuery()
         Catch ex As Exception
             MsgBox("Il y a eu un problème dans la base de données pour la mise à jour de l'Etat du livre" & vbNewLine & ex.Message.ToString)
+            Con.Close()
             Return False
         End Try
 
@@ -1294,6 +1300,7 @@ TARDIS:
 
         Catch ex As Exception
             MsgBox("Il y a eu un problème dans la base de données pour valider le retour." & vbNewLine & ex.Message.ToString)
+            Con.Close()
             Return False
         End Try
 
@@ -1332,6 +1339,7 @@ TARDIS:
             cmd.ExecuteNonQuery()
         Catch ex As Exception
             MsgBox("Impossible de créer la Table [Inventory]" & vbNewLine & ex.Message)
+            Con.Close()
             Return False
         End Try
         Con.Close()
@@ -1787,12 +1795,12 @@ TARDIS:
                     Con.Open()
                     Dim cmd As New SQLite.SQLiteCommand("DROP TABLE IF EXISTS Inventory;", Con)
                     cmd.ExecuteNonQuery()
+                    Retour = True
                 Catch ex As Exception
                     MsgBox("Il y a eu une erreur lors de la cloture de la table [Inventaire]" & vbNewLine & ex.Message)
                     Retour = False
                 Finally
                     Con.Close()
-                    Retour = True
                 End Try
 
         End Select
@@ -1934,6 +1942,7 @@ TARDIS:
                     Con.Close()
                 Catch ex As Exception
                     MsgBox(ex.Message.ToString)
+                    Con.Close()
                     Return False
 
                 End Try

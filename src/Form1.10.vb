@@ -17,6 +17,8 @@ Partial Public Class Form1
             Case 1
                 BookData = Biblio.BookFillDataset("SELECT AuthorID, AuthorName FROM Author ORDER BY AuthorName ASC;")
                 BookAuthorValue.DataSource = BookData.Tables(0)
+                ' Binding selects the first author; with none selected the table lists every book.
+                BookAuthorValue.SelectedIndex = -1
                 EditeurCollection = Biblio.FillSearchCollection("Editor")
                 BookEditorValue.AutoCompleteCustomSource = EditeurCollection
 
@@ -216,10 +218,9 @@ Partial Public Class Form1
                 Next
             Case "Par Auteur"
                 BookData = Biblio.BookFillDataset("SELECT AuthorID, AuthorName FROM Author WHERE AuthorID > 0 ORDER BY AuthorName ASC; SELECT Book.BookID AS BookID, Book.BookTitle AS BookTitle, Book.BookAuthorID AS BookAuthorID FROM Book INNER JOIN Moves ON MovesID = (SELECT Moves.MovesID FROM Moves WHERE Moves.BookID = Book.BookID ORDER BY Moves.MovesID DESC LIMIT 1) WHERE Moves.StatusID <> 6 ORDER BY Book.BookTitle ASC; SELECT AuthorID, AuthorBirthDate, AuthorBirthPlace, AuthorDeathDate, AuthorDeathPlace, AuthorNationality, AuthorWikiLink FROM Author WHERE AuthorID > 0;")
-                ' Here the author list stops at AuthorID > 0, so each non-null BookAuthorID among
-                ' the listed books must still match one of those authors, or adding this relation
-                ' throws.
-                BookData.Relations.Add("BookRelation", BookData.Tables(0).Columns("AuthorID"), BookData.Tables(1).Columns("BookAuthorID"))
+                ' Here the author list stops at AuthorID > 0, so this relation makes no constraint:
+                ' a listed book with the placeholder author 0 is simply under no author.
+                BookData.Relations.Add("BookRelation", BookData.Tables(0).Columns("AuthorID"), BookData.Tables(1).Columns("BookAuthorID"), False)
                 BookData.Relations.Add("AuthorRelation", BookData.Tables(0).Columns("AuthorID"), BookData.Tables(2).Columns("AuthorID"))
 
                 BiblioTree.Nodes.Clear()

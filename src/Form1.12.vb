@@ -346,16 +346,16 @@ Partial Public Class Form1
                     Dim columns As IEnumerable(Of DataGridViewColumn) = BookGrid.Columns.Cast(Of DataGridViewColumn)()
                     CSVData.AppendLine("sep=,") 'This is a special Instruction for EXCEL that ensures the correct Seperator is being used
 
-                    ' Each header is wrapped in double quotes so commas inside it do not split the
-                    ' field.
-                    CSVData.AppendLine(String.Join(",", columns.Select(Function(column) """" & column.HeaderText & """").ToArray()))
+                    ' Each header is wrapped in double quotes, with its own quotes doubled, so commas
+                    ' and quotes inside it do not split the field.
+                    CSVData.AppendLine(String.Join(",", columns.Select(Function(column) """" & Replace(column.HeaderText & "", """", """""") & """").ToArray()))
 
 
                     For Each row As DataGridViewRow In BookGrid.Rows
                         Dim cells As IEnumerable(Of DataGridViewCell) = row.Cells.Cast(Of DataGridViewCell)()
                         ' A cell with no value concatenates as an empty string, so it exports as
-                        ' "".
-                        CSVData.AppendLine(String.Join(",", cells.Select(Function(cell) """" & cell.Value & """").ToArray()))
+                        ' "". Quotes in a value are doubled.
+                        CSVData.AppendLine(String.Join(",", cells.Select(Function(cell) """" & Replace(cell.Value & "", """", """""") & """").ToArray()))
 
                     Next
                     ' The whole file is built in memory and written in one call.

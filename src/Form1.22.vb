@@ -169,24 +169,24 @@ Partial Public Class Form1
                 ' The four controls of a line are treated as a set: only AncienValue_ is tested
                 ' before all four are removed.
                 If InventoryOwner.CntrlExistsIn("AncienValue_" & ControlIndex, InventoryOwner.PaneauInventaire) Then
-                    InventoryOwner.PaneauInventaire.Controls.Remove(InventoryOwner.PaneauInventaire.Controls("Ancien_" & ControlIndex))
-                    InventoryOwner.PaneauInventaire.Controls.Remove(InventoryOwner.PaneauInventaire.Controls("New_" & ControlIndex))
-                    InventoryOwner.PaneauInventaire.Controls.Remove(InventoryOwner.PaneauInventaire.Controls("AncienValue_" & ControlIndex))
-                    InventoryOwner.PaneauInventaire.Controls.Remove(InventoryOwner.PaneauInventaire.Controls("NewValue_" & ControlIndex))
+                    InventoryOwner.PaneauInventaire.Controls("Ancien_" & ControlIndex)?.Dispose()
+                    InventoryOwner.PaneauInventaire.Controls("New_" & ControlIndex)?.Dispose()
+                    InventoryOwner.PaneauInventaire.Controls("AncienValue_" & ControlIndex)?.Dispose()
+                    InventoryOwner.PaneauInventaire.Controls("NewValue_" & ControlIndex)?.Dispose()
                 End If
                 ' With no match, the combo is disabled and ResultBox is shown again.
-                If InventoryOwner.CntrlExistsIn("CotationButton", InventoryOwner.PaneauInventaire) Then InventoryOwner.PaneauInventaire.Controls.Remove(InventoryOwner.PaneauInventaire.Controls("CotationButton"))
+                If InventoryOwner.CntrlExistsIn("CotationButton_" & ControlIndex, InventoryOwner.PaneauInventaire) Then InventoryOwner.PaneauInventaire.Controls("CotationButton_" & ControlIndex).Dispose()
                 InventoryCombo.Enabled = False
                 ResultBox.Visible = True
             Else
                 ' An empty box resets the line exactly as an unknown ID does.
                 If InventoryOwner.CntrlExistsIn("AncienValue_" & ControlIndex, InventoryOwner.PaneauInventaire) Then
-                    InventoryOwner.PaneauInventaire.Controls.Remove(InventoryOwner.PaneauInventaire.Controls("Ancien_" & ControlIndex))
-                    InventoryOwner.PaneauInventaire.Controls.Remove(InventoryOwner.PaneauInventaire.Controls("New_" & ControlIndex))
-                    InventoryOwner.PaneauInventaire.Controls.Remove(InventoryOwner.PaneauInventaire.Controls("AncienValue_" & ControlIndex))
-                    InventoryOwner.PaneauInventaire.Controls.Remove(InventoryOwner.PaneauInventaire.Controls("NewValue_" & ControlIndex))
+                    InventoryOwner.PaneauInventaire.Controls("Ancien_" & ControlIndex)?.Dispose()
+                    InventoryOwner.PaneauInventaire.Controls("New_" & ControlIndex)?.Dispose()
+                    InventoryOwner.PaneauInventaire.Controls("AncienValue_" & ControlIndex)?.Dispose()
+                    InventoryOwner.PaneauInventaire.Controls("NewValue_" & ControlIndex)?.Dispose()
                 End If
-                If InventoryOwner.CntrlExistsIn("CotationButton", InventoryOwner.PaneauInventaire) Then InventoryOwner.PaneauInventaire.Controls.Remove(InventoryOwner.PaneauInventaire.Controls("CotationButton"))
+                If InventoryOwner.CntrlExistsIn("CotationButton_" & ControlIndex, InventoryOwner.PaneauInventaire) Then InventoryOwner.PaneauInventaire.Controls("CotationButton_" & ControlIndex).Dispose()
                 InventoryCombo.Enabled = False
                 ResultBox.Visible = True
             End If
@@ -303,8 +303,8 @@ Partial Public Class Form1
         End Sub
 
         ''' <summary>
-        ''' KeyDown fires before the typed character reaches Text, so this check sees the content as
-        ''' it was before the key.
+        ''' Hooked to KeyUp, which fires after the keystroke has changed Text, so the check sees the
+        ''' current content.
         ''' </summary>
         Friend Sub OnSecondInventoryIdKeyDown(sender As Object, e As KeyEventArgs)
             ValidateSecondInventoryIdEntry()
@@ -320,22 +320,22 @@ Partial Public Class Form1
                     End If
                 Next
                 If InventoryOwnerSecond.CntrlExistsIn("AncienValue_" & SecondControlIndex, InventoryOwnerSecond.PaneauInventaire) Then
-                    InventoryOwnerSecond.PaneauInventaire.Controls.Remove(InventoryOwnerSecond.PaneauInventaire.Controls("Ancien_" & SecondControlIndex))
-                    InventoryOwnerSecond.PaneauInventaire.Controls.Remove(InventoryOwnerSecond.PaneauInventaire.Controls("New_" & SecondControlIndex))
-                    InventoryOwnerSecond.PaneauInventaire.Controls.Remove(InventoryOwnerSecond.PaneauInventaire.Controls("AncienValue_" & SecondControlIndex))
-                    InventoryOwnerSecond.PaneauInventaire.Controls.Remove(InventoryOwnerSecond.PaneauInventaire.Controls("NewValue_" & SecondControlIndex))
+                    InventoryOwnerSecond.PaneauInventaire.Controls("Ancien_" & SecondControlIndex)?.Dispose()
+                    InventoryOwnerSecond.PaneauInventaire.Controls("New_" & SecondControlIndex)?.Dispose()
+                    InventoryOwnerSecond.PaneauInventaire.Controls("AncienValue_" & SecondControlIndex)?.Dispose()
+                    InventoryOwnerSecond.PaneauInventaire.Controls("NewValue_" & SecondControlIndex)?.Dispose()
                 End If
-                If InventoryOwnerSecond.CntrlExistsIn("CotationButton", InventoryOwnerSecond.PaneauInventaire) Then InventoryOwnerSecond.PaneauInventaire.Controls.Remove(InventoryOwnerSecond.PaneauInventaire.Controls("CotationButton"))
+                If InventoryOwnerSecond.CntrlExistsIn("CotationButton_" & SecondControlIndex, InventoryOwnerSecond.PaneauInventaire) Then InventoryOwnerSecond.PaneauInventaire.Controls("CotationButton_" & SecondControlIndex).Dispose()
                 SecondInventoryCombo.Enabled = False
                 SecondResultBox.Visible = True
             Else
                 If InventoryOwnerSecond.CntrlExistsIn("AncienValue_" & SecondControlIndex, InventoryOwnerSecond.PaneauInventaire) Then
-                    InventoryOwnerSecond.PaneauInventaire.Controls.Remove(InventoryOwnerSecond.PaneauInventaire.Controls("Ancien_" & SecondControlIndex))
-                    InventoryOwnerSecond.PaneauInventaire.Controls.Remove(InventoryOwnerSecond.PaneauInventaire.Controls("New_" & SecondControlIndex))
-                    InventoryOwnerSecond.PaneauInventaire.Controls.Remove(InventoryOwnerSecond.PaneauInventaire.Controls("AncienValue_" & SecondControlIndex))
-                    InventoryOwnerSecond.PaneauInventaire.Controls.Remove(InventoryOwnerSecond.PaneauInventaire.Controls("NewValue_" & SecondControlIndex))
+                    InventoryOwnerSecond.PaneauInventaire.Controls("Ancien_" & SecondControlIndex)?.Dispose()
+                    InventoryOwnerSecond.PaneauInventaire.Controls("New_" & SecondControlIndex)?.Dispose()
+                    InventoryOwnerSecond.PaneauInventaire.Controls("AncienValue_" & SecondControlIndex)?.Dispose()
+                    InventoryOwnerSecond.PaneauInventaire.Controls("NewValue_" & SecondControlIndex)?.Dispose()
                 End If
-                If InventoryOwnerSecond.CntrlExistsIn("CotationButton", InventoryOwnerSecond.PaneauInventaire) Then InventoryOwnerSecond.PaneauInventaire.Controls.Remove(InventoryOwnerSecond.PaneauInventaire.Controls("CotationButton"))
+                If InventoryOwnerSecond.CntrlExistsIn("CotationButton_" & SecondControlIndex, InventoryOwnerSecond.PaneauInventaire) Then InventoryOwnerSecond.PaneauInventaire.Controls("CotationButton_" & SecondControlIndex).Dispose()
                 SecondInventoryCombo.Enabled = False
                 SecondResultBox.Visible = True
             End If

@@ -87,7 +87,7 @@ Partial Public Class Form1
         Dim PreviewBar As ToolBar = TryCast(previewdialog.Controls(0), ToolBar)
         If PreviewBar IsNot Nothing Then AddHandler PreviewBar.ButtonClick, AddressOf PreviewPrint
 
-        Me.Text = My.Application.Info.Title + " - " + String.Format("Version {0}.{1: 00}", My.Application.Info.Version.Major, My.Application.Info.Version.Minor)
+        Me.Text = My.Application.Info.Title + " - " + String.Format("Version {0}.{1:00}", My.Application.Info.Version.Major, My.Application.Info.Version.Minor)
         With PaneauGauche
             .Name = "PaneauGauche"
             .Dock = DockStyle.Left

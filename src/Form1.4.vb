@@ -45,10 +45,10 @@ Partial Public Class Form1
                             ValidForm = False
                         End If
                     ElseIf typevalue = "Book.BookReleaseYear" OrElse typevalue = "Book.BookAcquisitionYear" Then
-                        ' An empty year passes; only a non-empty year is compared with the current
-                        ' year.
+                        ' An empty year passes; a non-empty year must be a number no later than the
+                        ' current year.
                         If Not String.IsNullOrEmpty(PaneauInventaire.Controls("NewValue_" & I).Text) Then
-                            If CDbl(PaneauInventaire.Controls("NewValue_" & I).Text) > Today.Year Then
+                            If Not IsNumeric(PaneauInventaire.Controls("NewValue_" & I).Text) OrElse CDbl(PaneauInventaire.Controls("NewValue_" & I).Text) > Today.Year Then
                                 MsgBox("L'année indiquée dans le champ Nouvelle Valeur de la Ligne " & PaneauInventaire.Controls("Ligne_" & I).Text & " ne peut être dans le futur")
                                 ValidForm = False
                             End If

@@ -31,6 +31,9 @@ Partial Public Class Form1
                     ' that contains ToDelete but has fewer than three parts makes this index
                     ' throw.
                     If Split(PaneauRecherche.Controls(N).Tag, "_")(2) = "ToDelete" Then
+                        ' Disposed once the event that called this search (maybe a click on
+                        ' that very link) is over.
+                        BeginInvoke(New MethodInvoker(AddressOf PaneauRecherche.Controls(N).Dispose))
                         PaneauRecherche.Controls.RemoveAt(N)
                     End If
                 End If
@@ -96,6 +99,12 @@ Partial Public Class Form1
                             End If
                         Next
 
+                        ' A text made only of short words adds no fragment, and leaves no query to run.
+                        If ParameterCount = 0 Then
+                            MsgBox("Il faut 3 charactères au minimum pour lancer une recherche")
+                            LoadingPic.Visible = False
+                            Exit Sub
+                        End If
 
                         ' Every fragment ends in " UNION ALL ", which is 11 characters long.
                         ' Cutting the last 11 removes the trailing one before the derived table is
@@ -184,10 +193,9 @@ Partial Public Class Form1
                             End If
                         Next
 
-                        ' Count reaches 10 once nine rows have been drawn, and only then is the
-                        ' next-page link offered. The step of 9 matches the nine rows drawn per
-                        ' page.
-                        If Count = 10 Then
+                        ' A tenth row means there is more to show, and only then is the next-page
+                        ' link offered. The step of 9 matches the nine rows drawn per page.
+                        If BookData.Tables(0).Rows.Count = 10 Then
                             Dim NextPageLink As New LinkLabel
                             With NextPageLink
                                 .Tag = "NextPage_" & Count & "_ToDelete"
@@ -329,6 +337,12 @@ Partial Public Class Form1
 
                         Next
 
+                        ' A text made only of short words adds no fragment, and leaves no query to run.
+                        If ParameterCount = 0 Then
+                            MsgBox("Il faut 3 charactères au minimum pour lancer une recherche" & Chr(13) & Chr(10) & "ou un identifiant de Livre")
+                            LoadingPic.Visible = False
+                            Exit Sub
+                        End If
                         Requete = Requete.Substring(0, Requete.Length - 11)
                         ' Title hits weigh 1 against 0.01 for a resume hit. So a book matching one
                         ' word in its title outranks one matching that word in both resume and
@@ -402,7 +416,7 @@ Partial Public Class Form1
                             End If
                         Next
 
-                        If Count = 10 Then
+                        If BookData.Tables(0).Rows.Count = 10 Then
                             Dim NextPageLink As New LinkLabel
                             With NextPageLink
                                 .Tag = "NextPage_" & Count & "_ToDelete"
@@ -473,10 +487,15 @@ Partial Public Class Form1
                             End If
                         Next
 
+                        ' A text made only of short words adds no fragment, and leaves no query to run.
+                        If ParameterCount = 0 Then
+                            MsgBox("Il faut 3 charactères au minimum pour lancer une recherche")
+                            LoadingPic.Visible = False
+                            Exit Sub
+                        End If
                         Requete = Requete.Substring(0, Requete.Length - 11)
                         ' Pages here hold three borrowers. LIMIT 4 with Count < 4 draws at most
-                        ' three, and reaching Count = 4 brings the next-page link with a step of
-                        ' 3. Grouping is by the built full name, so borrowers sharing one are
+                        ' three, and a fourth row brings the next-page link with a step of 3. Grouping is by the built full name, so borrowers sharing one are
                         ' merged.
                         Requete = Requete & ") GROUP BY EmprunteurName ORDER BY SUM(Matched) DESC, EmprunteurName ASC LIMIT 4 OFFSET " & Offset & ";"
 
@@ -645,7 +664,7 @@ Partial Public Class Form1
                             End If
                         Next
 
-                        If Count = 4 Then
+                        If BookData.Tables(0).Rows.Count = 4 Then
                             Dim NextPageLink As New LinkLabel
                             With NextPageLink
                                 .Tag = "NextPage_" & Count & "_ToDelete"

@@ -289,6 +289,11 @@ Partial Public Class Form1
 
         e.Graphics.DrawRectangle(Pens.Black, rectSignatureAnim)
         e.Graphics.DrawRectangle(Pens.Black, rectSignatureEmp)
+
+        fntBorrow.Dispose()
+        fntBorrowItalics.Dispose()
+        fntBorrowTitle.Dispose()
+        fntBorrowLabel.Dispose()
     End Sub
 
     Private Sub EndPrint(ByVal sender As Object, ByVal e As Drawing.Printing.PrintEventArgs)

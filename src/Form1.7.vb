@@ -93,13 +93,13 @@ Partial Public Class Form1
         ' Books per page: space below the title and header, divided by the line pitch (font height
         ' plus a quarter), divided by the four lines each book takes. Example: 900 usable, title
         ' 40, header 22, font height 16 gives (900 - 40 - 22 - 20) / 20 / 4 = 10.2, so 10 books.
-        ' Math.Round rounds to nearest, so the result can also round up.
-        Dim entrylimit As Integer = Math.Round((usefullheight - cotationheight - lineheight - 20) / (detailfont.Height + detailfont.Height / 4) / 4)
+        ' Math.Floor keeps only the books that fit.
+        Dim entrylimit As Integer = Math.Floor((usefullheight - cotationheight - lineheight - 20) / (detailfont.Height + detailfont.Height / 4) / 4)
 
         xplus.Add(debutx + size)
-        e.Graphics.DrawLine(Pens.Black, xplus(0), debuty + cotationheight + 10, xplus(0), usefullheight)
+        e.Graphics.DrawLine(Pens.Black, xplus(0), debuty + cotationheight + 10, xplus(0), debuty + usefullheight)
 
-        e.Graphics.DrawLine(Pens.Black, debutx, debuty + cotationheight + lineheight + 10, usefullwidth, debuty + cotationheight + lineheight + 10)
+        e.Graphics.DrawLine(Pens.Black, debutx, debuty + cotationheight + lineheight + 10, debutx + usefullwidth, debuty + cotationheight + lineheight + 10)
 
         ' Any other setting value adds no column, so rows show only the line number and the
         ' details.
@@ -110,7 +110,7 @@ Partial Public Class Form1
                 e.Graphics.DrawString("Emplacement", lignefont, Brushes.Black, xplus(0), debuty + cotationheight + 10)
 
                 xplus.Add(xplus(0) + size)
-                e.Graphics.DrawLine(Pens.Black, xplus(1), debuty + cotationheight + 10, xplus(1), usefullheight)
+                e.Graphics.DrawLine(Pens.Black, xplus(1), debuty + cotationheight + 10, xplus(1), debuty + usefullheight)
 
             Case "Cotation DEWEY"
 
@@ -118,7 +118,7 @@ Partial Public Class Form1
                 e.Graphics.DrawString("Cotation", lignefont, Brushes.Black, xplus(0), debuty + cotationheight + 10)
 
                 xplus.Add(xplus(0) + size)
-                e.Graphics.DrawLine(Pens.Black, xplus(1), debuty + cotationheight + 10, xplus(1), usefullheight)
+                e.Graphics.DrawLine(Pens.Black, xplus(1), debuty + cotationheight + 10, xplus(1), debuty + usefullheight)
 
             Case "Les Deux"
 
@@ -126,13 +126,13 @@ Partial Public Class Form1
                 e.Graphics.DrawString("Cotation", lignefont, Brushes.Black, xplus(0), debuty + cotationheight + 10)
 
                 xplus.Add(xplus(0) + size)
-                e.Graphics.DrawLine(Pens.Black, xplus(1), debuty + cotationheight + 10, xplus(1), usefullheight)
+                e.Graphics.DrawLine(Pens.Black, xplus(1), debuty + cotationheight + 10, xplus(1), debuty + usefullheight)
 
                 size = e.Graphics.MeasureString("Emplacement", lignefont).Width
                 e.Graphics.DrawString("Emplacement", lignefont, Brushes.Black, xplus(1), debuty + cotationheight + 10)
 
                 xplus.Add(xplus(1) + size)
-                e.Graphics.DrawLine(Pens.Black, xplus(2), debuty + cotationheight + 10, xplus(2), usefullheight)
+                e.Graphics.DrawLine(Pens.Black, xplus(2), debuty + cotationheight + 10, xplus(2), debuty + usefullheight)
 
         End Select
 
@@ -292,11 +292,12 @@ Partial Public Class Form1
             row = row + 1
 
             currentx = debuty + cotationheight + lineheight + 20 + (row * (detailfont.Height + detailfont.Height / 4))
-            e.Graphics.DrawLine(Pens.Gray, debutx, currentx, usefullwidth, currentx)
+            e.Graphics.DrawLine(Pens.Gray, debutx, currentx, debutx + usefullwidth, currentx)
 
             ' row counts text lines and each book uses exactly four (three increments inside the
-            ' case plus one after it), so row / 4 is the number of books drawn on this page.
-            If row / 4 >= entrylimit Then
+            ' case plus one after it), so row / 4 is the number of books drawn on this page. A
+            ' full page asks for another only when this status has a book left for it.
+            If row / 4 >= entrylimit AndAlso Biblio.BookFillDataset(Detail.Substring(0, Detail.LastIndexOf(" LIMIT ")) & " LIMIT 1 OFFSET " & entrylimit * (PrintInventoryLimit + 1)).Tables(0).Rows.Count > 0 Then
 
                 e.HasMorePages = True
                 ' Ask for one more page of this status: the next query's offset, the page number
@@ -341,6 +342,7 @@ Partial Public Class Form1
                     PrintInventoryTotalPage = 1
                     PrintInventoryPage = 1
                     PrintInventoryStatus = 0
+                    PrintInventoryLimit = 0
                     Exit Do
 
                 Else
@@ -370,6 +372,11 @@ Partial Public Class Form1
 
         End If
 
+        lignefont.Dispose()
+        cotationfont.Dispose()
+        fieldfont.Dispose()
+        detailfont.Dispose()
+        titlefont.Dispose()
 
     End Sub
     ''' <summary>

@@ -315,7 +315,8 @@ Aucun Status ou Fond Sélectionné")
     Private Sub FillDeweyInventory(sender As Object, e As EventArgs)
         Dim ChosenButton As Button = DirectCast(sender, Button)
         Dim NumLine As String = ""
-        If String.IsNullOrEmpty(PaneauInventaire.Controls("AncienValue_" & ChosenButton.Tag.ToString).Text) Then
+        ' An old value without a "-", empty or a bare Dewey number, has no author letters to reuse.
+        If Not PaneauInventaire.Controls("AncienValue_" & ChosenButton.Tag.ToString).Text.Contains("-") Then
             Dim LineId As Long = 0
             ' The line ID is parsed to a Long first, so only a number reaches the SQL text, and
             ' unparsable text becomes 0.
@@ -332,9 +333,8 @@ Aucun Status ou Fond Sélectionné")
                     NumLine = UCase(Strings.Left(AuthName(2), 3))
             End Select
         Else
-            ' Reuses the author letters of the old shelf mark: "843-HUG" gives "HUG". The old
-            ' value must contain a "-", and only the text between the first and second dash is
-            ' kept.
+            ' Reuses the author letters of the old shelf mark: "843-HUG" gives "HUG". Only the
+            ' text between the first and second dash is kept.
             NumLine = Split(PaneauInventaire.Controls("AncienValue_" & ChosenButton.Tag.ToString).Text, "-")(1)
         End If
         If Dewey.ShowDialog(Me) = Windows.Forms.DialogResult.OK Then

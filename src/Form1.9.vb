@@ -59,10 +59,10 @@ Partial Public Class Form1
         ' The old editor and Dewey button are removed so the new editor can be of a different kind
         ' for the newly chosen column.
         If CntrlExistsIn("CotationButton_" & ligne, PaneauInventaire) Then
-            PaneauInventaire.Controls.Remove(PaneauInventaire.Controls("CotationButton_" & ligne))
+            PaneauInventaire.Controls("CotationButton_" & ligne).Dispose()
         End If
         If CntrlExistsIn("NewValue_" & ligne, PaneauInventaire) Then
-            PaneauInventaire.Controls.Remove(PaneauInventaire.Controls("NewValue_" & ligne))
+            PaneauInventaire.Controls("NewValue_" & ligne).Dispose()
         End If
 
 
@@ -112,6 +112,7 @@ Partial Public Class Form1
                 PaneauInventaire.Controls.AddRange(New Control() {NewVal})
                 BookData = Biblio.BookFillDataset("SELECT AuthorID, AuthorName FROM Author ORDER BY AuthorName ASC;")
                 NewVal.DataSource = BookData.Tables(0)
+                NewVal.SelectedIndex = -1
 
             Case "Genre.GenreName"
                 ' The default DropDown style lets the user type, which is what allows the

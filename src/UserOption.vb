@@ -75,6 +75,7 @@ Public Class UserOption
                         Else
                             MsgBox("Impossible de démarrer l'application.")
                             Application.Exit()
+                            Exit Sub
                         End If
                     Else
                         MsgBox("Le Nom de la base de donnée a été trouvé." & vbCrLf & "Les autres options sont remises à zéro")
@@ -91,9 +92,11 @@ Public Class UserOption
                            "L'application va fermer." & vbCrLf &
                            ex2.Message)
                     Application.Exit()
+                    Exit Sub
                 End Try
+            Finally
+                fs.Close()
             End Try
-            fs.Close()
             ' The database name is resolved relative to UserPath. If the file is absent and the
             ' user agrees, the name is cleared to empty, the same state as when neither file
             ' exists.

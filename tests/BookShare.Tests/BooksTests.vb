@@ -47,6 +47,13 @@ Public Class BooksTests
             Assert.Equal("Les Misérables", Library.Field(Of TreeView)(form, "BiblioTree").Nodes(0).Nodes(0).Text)
             Assert.StartsWith("Il y a 1 Livre", Library.Field(Of Label)(form, "InfoBookLabel").Text)
             Assert.Equal("", Library.Field(Of TextBox)(form, "BookTitreValue").Text)
+
+            ' A new book opened from a shown book lists every book, whoever comes first among the authors.
+            AddAuthor(form, "Alexandre Dumas")
+            AddBook(form, "Les Trois Mousquetaires", "Alexandre Dumas")
+            Library.Call(form, "ShowBook", 1)
+            Library.Click(form, "NouveauLivreToolStripMenuItem")
+            Assert.Equal(2, Library.Field(Of DataGridView)(form, "BookTable").Rows.Count)
         End Using
     End Sub
 
@@ -179,6 +186,9 @@ Public Class BooksTests
             form.UserSettings.Gestion_User = True
             Assert.False(add("Titre", 1, "Roman", "", "", "", "Neuf"))
             Assert.True(add("Titre", 1, "Roman", "", "Etagère 1", "", "Neuf"))
+            ' A failed insert, here a page count that is no number, adds nothing.
+            Assert.False(form.Biblio.AddBook(0, "Titre 2", 1, "", "", "", "Roman", "abc", "/", "Etagère 1", "", "", "", "Neuf", "", 0, "", "", "", ""))
+            Assert.Equal(2, books.Query("SELECT * FROM Moves").Count)
 
             Assert.Equal({"Le Titre ne peut être vide", "Aucun Auteur Sélectionné", "Le Genre ne peut être vide", "L'année de Parution ne peut être dans le futur"}, books.Messages.Take(4))
             Assert.StartsWith("La Valeur de Cotation n'est pas définie", books.Messages(4))

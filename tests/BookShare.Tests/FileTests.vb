@@ -25,6 +25,9 @@ Public Class FileTests
             form.Biblio.AddAuthor(0, "Victor Hugo", 0, 0, 0, "AD", 0, 0, 0, "AD", False, "", "", "", "", "", "")
             form.Biblio.AddValue("Fond", "Jeunesse")
             form.Biblio.AddBook(0, "Les Misérables", 1, "", "", "", "Roman", "", "/", "", "", "", "", "Neuf", "", 2, "", "", "", "")
+            ' A book left with the placeholder author 0 is under no author in the tree.
+            form.Biblio.AddBook(0, "Sans Auteur", 1, "", "", "", "Roman", "", "/", "", "", "", "", "Neuf", "", 0, "", "", "", "")
+            books.Query("UPDATE Book SET BookAuthorID = 0 WHERE BookID = 2")
             books.Dialogs.Enqueue(Sub(dialog)
                                       Library.Field(Of Button)(dialog, "BackColorButton").BackColor = Drawing.Color.DarkRed
                                       Library.Field(Of ComboBox)(dialog, "Tree").SelectedItem = "Par Auteur"
@@ -43,6 +46,7 @@ Public Class FileTests
             Assert.Equal("Elève", books.Query("SELECT RoleName FROM Role").Single()(0))
             Assert.Equal(Drawing.Color.DarkRed.ToArgb, Library.Field(Of Panel)(form, "PaneauPrincipal").BackColor.ToArgb)
             Assert.Equal("Auteurs", Library.Field(Of TreeView)(form, "BiblioTree").Nodes(0).Text)
+            Assert.Equal("Titre : Les Misérables", Library.Field(Of TreeView)(form, "BiblioTree").Nodes(0).Nodes(0).Nodes(1).Nodes.Cast(Of TreeNode)().Single().Text)
             Assert.Contains("Par Auteur", File.ReadAllText(Path.Combine(books.DataDir, "userconfig.ini")))
         End Using
     End Sub

@@ -72,6 +72,21 @@ Public Class InventoryTests
                            choice.SelectedValue = element
                            Library.Call(form, "ElementValueChanged", choice, EventArgs.Empty)
                        End Sub
+            ' A year that is no number gets the message, not a crash.
+            line(1, "Book.BookReleaseYear")
+            Screen(form).Controls("NewValue_1").Text = "18a2"
+            Library.Press(Screen(form), "CONFIRMER LES CORRECTIONS")
+            Assert.StartsWith("L'année indiquée dans le champ Nouvelle Valeur de la Ligne 1", books.Messages.Last())
+            ' An old shelf mark without a dash takes the author's letters.
+            books.Query("UPDATE Book SET BookCotation = '840' WHERE BookID = 1")
+            line(1, "Book.BookCotation")
+            books.Dialogs.Enqueue(Sub(picker)
+                                      Dim list = picker.Controls.OfType(Of DataGridView)().Single()
+                                      list.CurrentCell = list.Rows.Cast(Of DataGridViewRow)().First(Function(r) CStr(r.Cells(0).Value) = "800").Cells(0)
+                                      picker.AcceptButton.PerformClick()
+                                  End Sub)
+            Library.Call(Screen(form).Controls("CotationButton_1"), "OnClick", EventArgs.Empty)
+            Assert.Equal("800-ZOL", Screen(form).Controls("NewValue_1").Text)
             line(1, "Book.BookTitle")
             Screen(form).Controls("NewValue_1").Text = "Les Misérables, tome 1"
             Library.Press(Screen(form), "+")
@@ -117,6 +132,30 @@ Public Class InventoryTests
             Assert.Empty(books.Query("SELECT name FROM sqlite_master WHERE name = 'Inventory'"))
             Assert.False(form.UserSettings.Inventory)
             Assert.True(form.NouveauLivreToolStripMenuItem.Enabled)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub ThePrintAfterThePreviewListsTheSamePages()
+        Using books As New Library
+            Dim form = books.Start()
+            form.Biblio.AddAuthor(0, "Emile Zola", 0, 0, 0, "AD", 0, 0, 0, "AD", False, "", "", "", "", "", "")
+            For n = 1 To 25
+                form.Biblio.AddBook(0, "Les Rougon-Macquart " & n, 1, "", "", "", "Roman", "", "/", "A" & n, "", "", "", "Neuf", "", 0, "", "", "", "")
+            Next
+            form.InventoryProgress = New ProgressBar
+            form.Biblio.LaunchInventory(New List(Of Integer) From {2}, New List(Of Integer) From {1}, True, "", "", "0", "0", False, False)
+            Library.Field(Of List(Of Integer))(form, "InventorySelectedStatus").Add(2)
+            Dim controller As New Drawing.Printing.PreviewPrintController
+            Dim document As New Drawing.Printing.PrintDocument With {.PrintController = controller}
+            AddHandler document.PrintPage, Sub(sender, e) Library.Call(form, "DoPrintInventory", sender, e)
+            Dim pages = Function()
+                            document.Print()
+                            Return controller.GetPreviewPageInfo().Length
+                        End Function
+            Dim previewed = pages()
+            Assert.True(previewed > 1)
+            Assert.Equal(previewed, pages())
         End Using
     End Sub
 

@@ -101,6 +101,12 @@ Public Class SearchTests
             OpenSearch(form)
             Assert.Empty(Search(form, "AuthorSearch", "Hu"))
             Assert.Equal("Il faut 3 charactères au minimum pour lancer une recherche", books.Messages.Single())
+            ' Words all shorter than 3 characters are refused the same way, whatever the kind.
+            For Each kind In {"AuthorSearch", "BookSearch", "UserSearch"}
+                Assert.Empty(Search(form, kind, "de la"))
+                Assert.StartsWith("Il faut 3 charactères au minimum pour lancer une recherche", books.Messages.Last())
+            Next
+            Assert.Equal(4, books.Messages.Count)
 
             form.Biblio.AddAuthor(0, "Victor Hugo", 0, 0, 0, "AD", 0, 0, 0, "AD", False, "", "", "", "", "", "")
             Assert.Empty(Search(form, "AuthorSearch", "Hugo"))
