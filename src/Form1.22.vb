@@ -166,8 +166,10 @@ Partial Public Class Form1
                         Return
                     End If
                 Next
+                ' The line's Dewey button goes first, since the layout places it after NewValue_.
                 ' The four controls of a line are treated as a set: only AncienValue_ is tested
                 ' before all four are removed.
+                If InventoryOwner.CntrlExistsIn("CotationButton_" & ControlIndex, InventoryOwner.PaneauInventaire) Then InventoryOwner.PaneauInventaire.Controls("CotationButton_" & ControlIndex).Dispose()
                 If InventoryOwner.CntrlExistsIn("AncienValue_" & ControlIndex, InventoryOwner.PaneauInventaire) Then
                     InventoryOwner.PaneauInventaire.Controls("Ancien_" & ControlIndex)?.Dispose()
                     InventoryOwner.PaneauInventaire.Controls("New_" & ControlIndex)?.Dispose()
@@ -175,18 +177,17 @@ Partial Public Class Form1
                     InventoryOwner.PaneauInventaire.Controls("NewValue_" & ControlIndex)?.Dispose()
                 End If
                 ' With no match, the combo is disabled and ResultBox is shown again.
-                If InventoryOwner.CntrlExistsIn("CotationButton_" & ControlIndex, InventoryOwner.PaneauInventaire) Then InventoryOwner.PaneauInventaire.Controls("CotationButton_" & ControlIndex).Dispose()
                 InventoryCombo.Enabled = False
                 ResultBox.Visible = True
             Else
                 ' An empty box resets the line exactly as an unknown ID does.
+                If InventoryOwner.CntrlExistsIn("CotationButton_" & ControlIndex, InventoryOwner.PaneauInventaire) Then InventoryOwner.PaneauInventaire.Controls("CotationButton_" & ControlIndex).Dispose()
                 If InventoryOwner.CntrlExistsIn("AncienValue_" & ControlIndex, InventoryOwner.PaneauInventaire) Then
                     InventoryOwner.PaneauInventaire.Controls("Ancien_" & ControlIndex)?.Dispose()
                     InventoryOwner.PaneauInventaire.Controls("New_" & ControlIndex)?.Dispose()
                     InventoryOwner.PaneauInventaire.Controls("AncienValue_" & ControlIndex)?.Dispose()
                     InventoryOwner.PaneauInventaire.Controls("NewValue_" & ControlIndex)?.Dispose()
                 End If
-                If InventoryOwner.CntrlExistsIn("CotationButton_" & ControlIndex, InventoryOwner.PaneauInventaire) Then InventoryOwner.PaneauInventaire.Controls("CotationButton_" & ControlIndex).Dispose()
                 InventoryCombo.Enabled = False
                 ResultBox.Visible = True
             End If
@@ -319,23 +320,23 @@ Partial Public Class Form1
                         Return
                     End If
                 Next
+                If InventoryOwnerSecond.CntrlExistsIn("CotationButton_" & SecondControlIndex, InventoryOwnerSecond.PaneauInventaire) Then InventoryOwnerSecond.PaneauInventaire.Controls("CotationButton_" & SecondControlIndex).Dispose()
                 If InventoryOwnerSecond.CntrlExistsIn("AncienValue_" & SecondControlIndex, InventoryOwnerSecond.PaneauInventaire) Then
                     InventoryOwnerSecond.PaneauInventaire.Controls("Ancien_" & SecondControlIndex)?.Dispose()
                     InventoryOwnerSecond.PaneauInventaire.Controls("New_" & SecondControlIndex)?.Dispose()
                     InventoryOwnerSecond.PaneauInventaire.Controls("AncienValue_" & SecondControlIndex)?.Dispose()
                     InventoryOwnerSecond.PaneauInventaire.Controls("NewValue_" & SecondControlIndex)?.Dispose()
                 End If
-                If InventoryOwnerSecond.CntrlExistsIn("CotationButton_" & SecondControlIndex, InventoryOwnerSecond.PaneauInventaire) Then InventoryOwnerSecond.PaneauInventaire.Controls("CotationButton_" & SecondControlIndex).Dispose()
                 SecondInventoryCombo.Enabled = False
                 SecondResultBox.Visible = True
             Else
+                If InventoryOwnerSecond.CntrlExistsIn("CotationButton_" & SecondControlIndex, InventoryOwnerSecond.PaneauInventaire) Then InventoryOwnerSecond.PaneauInventaire.Controls("CotationButton_" & SecondControlIndex).Dispose()
                 If InventoryOwnerSecond.CntrlExistsIn("AncienValue_" & SecondControlIndex, InventoryOwnerSecond.PaneauInventaire) Then
                     InventoryOwnerSecond.PaneauInventaire.Controls("Ancien_" & SecondControlIndex)?.Dispose()
                     InventoryOwnerSecond.PaneauInventaire.Controls("New_" & SecondControlIndex)?.Dispose()
                     InventoryOwnerSecond.PaneauInventaire.Controls("AncienValue_" & SecondControlIndex)?.Dispose()
                     InventoryOwnerSecond.PaneauInventaire.Controls("NewValue_" & SecondControlIndex)?.Dispose()
                 End If
-                If InventoryOwnerSecond.CntrlExistsIn("CotationButton_" & SecondControlIndex, InventoryOwnerSecond.PaneauInventaire) Then InventoryOwnerSecond.PaneauInventaire.Controls("CotationButton_" & SecondControlIndex).Dispose()
                 SecondInventoryCombo.Enabled = False
                 SecondResultBox.Visible = True
             End If

@@ -87,6 +87,11 @@ Public Class InventoryTests
                                   End Sub)
             Library.Call(Screen(form).Controls("CotationButton_1"), "OnClick", EventArgs.Empty)
             Assert.Equal("800-ZOL", Screen(form).Controls("NewValue_1").Text)
+            ' A line number that is not in the inventory clears the line, its Dewey button too.
+            Dim wrong = DirectCast(Screen(form).Controls("Ligne_1"), TextBox)
+            wrong.Text = "99"
+            Library.Call(wrong, "OnKeyUp", New KeyEventArgs(Keys.D9))
+            Assert.False(Screen(form).Controls.ContainsKey("CotationButton_1"))
             line(1, "Book.BookTitle")
             Screen(form).Controls("NewValue_1").Text = "Les Misérables, tome 1"
             Library.Press(Screen(form), "+")
