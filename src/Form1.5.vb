@@ -495,8 +495,8 @@ Partial Public Class Form1
                         End If
                         Requete = Requete.Substring(0, Requete.Length - 11)
                         ' Pages here hold three borrowers. LIMIT 4 with Count < 4 draws at most
-                        ' three, and a fourth row brings the next-page link with a step of 3. Grouping is by the built full name, so borrowers sharing one are
-                        ' merged.
+                        ' three, and a fourth row brings the next-page link with a step of 3.
+                        ' Grouping is by the built full name, so borrowers sharing one are merged.
                         Requete = Requete & ") GROUP BY EmprunteurName ORDER BY SUM(Matched) DESC, EmprunteurName ASC LIMIT 4 OFFSET " & Offset & ";"
 
                         'FIRST: Get all IDs needed (with real count)
