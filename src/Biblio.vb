@@ -1,4 +1,3 @@
-Imports System.Data.OleDb
 Imports System.Data.Common
 Imports System.Data
 Imports System.Globalization

@@ -4,7 +4,6 @@ Imports System.IO
 Imports System.Type
 Imports System.Threading.Thread
 Imports System.Drawing.Drawing2D
-Imports System.Drawing.Blend
 
 
 Partial Public Class Form1

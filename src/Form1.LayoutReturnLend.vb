@@ -1,6 +1,5 @@
 Imports System.ComponentModel
 Imports System.Data.Common
-Imports System.Data.SqlClient
 Imports System.Data.SQLite
 Imports System.Runtime.Serialization.Formatters.Soap
 Imports System.IO.Compression

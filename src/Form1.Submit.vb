@@ -1,6 +1,5 @@
 Imports System.IO
 Imports System.Media
-Imports System.Data.SqlClient
 Imports System.Data.SQLite
 Imports System.IO.Compression
 Partial Public Class Form1

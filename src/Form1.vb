@@ -3,7 +3,6 @@ Imports System.ComponentModel
 Imports System.Drawing.Printing
 Imports System.Security.Permissions
 Imports System.Windows.Forms.VisualStyles.VisualStyleElement.Window
-Imports NoFocusCues
 <Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()>
 Partial Public Class Form1
     Inherits System.Windows.Forms.Form
