@@ -198,23 +198,21 @@ Partial Public Class Form1
     ''' Link-click state for one search result. All six links run the same search with the stored
     ''' score and index.
     ''' </summary>
-    Friend Delegate Sub VoidCallback()
-
     Friend NotInheritable Class SearchLinkHandlers
         Public ScoreValue As Single
         Public ResultIndex As Integer
         Public SearchOwner As Form1
-        Public FirstLinkAction As VoidCallback
+        Public FirstLinkAction As Action
         Public FirstLinkHandler As LinkLabelLinkClickedEventHandler
-        Public SecondLinkAction As VoidCallback
+        Public SecondLinkAction As Action
         Public SecondLinkHandler As LinkLabelLinkClickedEventHandler
-        Public ThirdLinkAction As VoidCallback
+        Public ThirdLinkAction As Action
         Public ThirdLinkHandler As LinkLabelLinkClickedEventHandler
-        Public FourthLinkAction As VoidCallback
+        Public FourthLinkAction As Action
         Public FourthLinkHandler As LinkLabelLinkClickedEventHandler
-        Public FifthLinkAction As VoidCallback
+        Public FifthLinkAction As Action
         Public FifthLinkHandler As LinkLabelLinkClickedEventHandler
-        Public SixthLinkAction As VoidCallback
+        Public SixthLinkAction As Action
         Public SixthLinkHandler As LinkLabelLinkClickedEventHandler
 
         ''' <summary>
