@@ -358,8 +358,8 @@ Public Class Biblio
         Dim BookFilljeu As DataSet = New DataSet
         Try
             Con.Open()
-            Dim BookFilldaOleDb As SQLite.SQLiteDataAdapter = New SQLite.SQLiteDataAdapter(BookFillSQLString, Con)
-            BookFilldaOleDb.Fill(BookFilljeu)
+            Dim BookFillAdapter As SQLite.SQLiteDataAdapter = New SQLite.SQLiteDataAdapter(BookFillSQLString, Con)
+            BookFillAdapter.Fill(BookFilljeu)
         Catch ex As Exception
             MsgBox("Impossible de charger les données" & vbNewLine & ex.Message & vbNewLine & BookFillSQLString, MsgBoxStyle.OkOnly, vbNullString)
         Finally
@@ -374,11 +374,11 @@ Public Class Biblio
 
         Try
             Con.Open()
-            Dim BookFilldaOleDb As SQLite.SQLiteDataAdapter = New SQLite.SQLiteDataAdapter(BookFillSQLString, Con)
-            Dim BookFillSqlParameters As SQLite.SQLiteParameterCollection = BookFilldaOleDb.SelectCommand.Parameters
+            Dim BookFillAdapter As SQLite.SQLiteDataAdapter = New SQLite.SQLiteDataAdapter(BookFillSQLString, Con)
+            Dim BookFillSqlParameters As SQLite.SQLiteParameterCollection = BookFillAdapter.SelectCommand.Parameters
 
             BookFillSqlParameters.Add("@Parameter", DbType.String).Value = BookFillParameter
-            BookFilldaOleDb.Fill(BookFilljeu)
+            BookFillAdapter.Fill(BookFilljeu)
         Catch ex As Exception
             MsgBox("Impossible de charger les données" & vbNewLine & ex.Message & vbNewLine & BookFillSQLString, MsgBoxStyle.OkOnly, vbNullString)
 
@@ -395,15 +395,15 @@ Public Class Biblio
         Try
             Con.Open()
             Dim i As Int32 = 0
-            Dim BookFilldaOleDb As SQLite.SQLiteDataAdapter = New SQLite.SQLiteDataAdapter(BookFillSQLString, Con)
-            Dim BookFillSqlParameters As SQLite.SQLiteParameterCollection = BookFilldaOleDb.SelectCommand.Parameters
+            Dim BookFillAdapter As SQLite.SQLiteDataAdapter = New SQLite.SQLiteDataAdapter(BookFillSQLString, Con)
+            Dim BookFillSqlParameters As SQLite.SQLiteParameterCollection = BookFillAdapter.SelectCommand.Parameters
 
             For Each sqlValue In BookFillParameter
                 BookFillSqlParameters.Add("@Parameter" & i & "", DbType.String).Value = BookFillParameter(i)
                 i = i + 1
             Next
 
-            BookFilldaOleDb.Fill(BookFilljeu)
+            BookFillAdapter.Fill(BookFilljeu)
         Catch ex As Exception
             MsgBox("Impossible de charger les données" & vbNewLine & ex.Message & vbNewLine & BookFillSQLString, MsgBoxStyle.OkOnly, vbNullString)
         Finally

@@ -18,46 +18,46 @@ Partial Public Class Form1
     Private Sub CategoryClick(ByVal sender As Object, ByVal e As EventArgs)
 
         If TypeOf sender Is PictureBox Then
-            Dim enclickedcat As PictureBox = sender
+            Dim clickedcat As PictureBox = sender
             ' Active flags each get their own color, and inactive ones all share the gray flag.
             ' Names not listed below change nothing.
-            If enclickedcat.Tag = "False" Then
-                Select Case enclickedcat.Name
+            If clickedcat.Tag = "False" Then
+                Select Case clickedcat.Name
                     Case Is = "SearchCategoryTitle"
-                        enclickedcat.Image = My.Resources.greenflag
-                        enclickedcat.Tag = "True"
+                        clickedcat.Image = My.Resources.greenflag
+                        clickedcat.Tag = "True"
                         CategoryToolTip.SetToolTip(SearchCategoryTitle, "Recherche filtrée sur Titre." & vbNewLine & "Cliquez pour désactiver")
                     Case Is = "SearchCategoryResume"
-                        enclickedcat.Image = My.Resources.redflag
-                        enclickedcat.Tag = "True"
+                        clickedcat.Image = My.Resources.redflag
+                        clickedcat.Tag = "True"
                         CategoryToolTip.SetToolTip(SearchCategoryResume, "Recherche filtrée sur Résumé." & vbNewLine & "Cliquez pour désactiver")
                     Case Is = "SearchCategoryTag"
-                        enclickedcat.Image = My.Resources.yellowflag
-                        enclickedcat.Tag = "True"
+                        clickedcat.Image = My.Resources.yellowflag
+                        clickedcat.Tag = "True"
                         CategoryToolTip.SetToolTip(SearchCategoryTag, "Recherche filtrée sur Mots Clés." & vbNewLine & "Cliquez pour désactiver")
                     Case Is = "SearchCategoryChildTag"
-                        enclickedcat.Image = My.Resources.purpleflag
-                        enclickedcat.Tag = "True"
+                        clickedcat.Image = My.Resources.purpleflag
+                        clickedcat.Tag = "True"
                         CategoryToolTip.SetToolTip(SearchCategoryChildTag, "Recherche filtrée sur Mots Clés Enfant." & vbNewLine & "Cliquez pour désactiver")
                 End Select
 
             Else
-                Select Case enclickedcat.Name
+                Select Case clickedcat.Name
                     Case Is = "SearchCategoryTitle"
-                        enclickedcat.Image = My.Resources.grayflag
-                        enclickedcat.Tag = "False"
+                        clickedcat.Image = My.Resources.grayflag
+                        clickedcat.Tag = "False"
                         CategoryToolTip.SetToolTip(SearchCategoryTitle, "Recherche filtrée sur Titre." & vbNewLine & "Cliquez pour activer")
                     Case Is = "SearchCategoryResume"
-                        enclickedcat.Image = My.Resources.grayflag
-                        enclickedcat.Tag = "False"
+                        clickedcat.Image = My.Resources.grayflag
+                        clickedcat.Tag = "False"
                         CategoryToolTip.SetToolTip(SearchCategoryResume, "Recherche filtrée sur Résumé." & vbNewLine & "Cliquez pour activer")
                     Case Is = "SearchCategoryTag"
-                        enclickedcat.Image = My.Resources.grayflag
-                        enclickedcat.Tag = "False"
+                        clickedcat.Image = My.Resources.grayflag
+                        clickedcat.Tag = "False"
                         CategoryToolTip.SetToolTip(SearchCategoryTag, "Recherche filtrée sur Mots Clés." & vbNewLine & "Cliquez pour activer")
                     Case Is = "SearchCategoryChildTag"
-                        enclickedcat.Image = My.Resources.grayflag
-                        enclickedcat.Tag = "False"
+                        clickedcat.Image = My.Resources.grayflag
+                        clickedcat.Tag = "False"
                         CategoryToolTip.SetToolTip(SearchCategoryChildTag, "Recherche filtrée sur Mots Clés Enfant." & vbNewLine & "Cliquez pour activer")
                 End Select
             End If

@@ -305,7 +305,7 @@ Partial Public Class Form1
         ''' Hooked to KeyUp, which fires after the keystroke has changed Text, so the check sees the
         ''' current content.
         ''' </summary>
-        Friend Sub OnSecondInventoryIdKeyDown(sender As Object, e As KeyEventArgs)
+        Friend Sub OnSecondInventoryIdKeyUp(sender As Object, e As KeyEventArgs)
             ValidateSecondInventoryIdEntry()
         End Sub
 

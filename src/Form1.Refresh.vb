@@ -7,7 +7,7 @@ Partial Public Class Form1
     ''' other Type only reloads genres.
     ''' </summary>
     Private Sub RefreshBook(ByVal Type As Integer, ByVal ID As Integer)
-        Dim BeaverSource As New BindingSource()
+        Dim FondSource As New BindingSource()
         ' Genres load the same way for both types and start with nothing selected.
         BookData = Biblio.BookFillDataset("SELECT GenreID, GenreName FROM Genre ORDER BY GenreName ASC;")
         BookGenreValue.DataSource = BookData.Tables(0)
@@ -30,8 +30,8 @@ Partial Public Class Form1
                 BookData = Biblio.BookFillDataset("SELECT FondID, FondName FROM Fond WHERE FondID > 1;")
                 ' The fond list is bound through a new BindingSource each call, while the other
                 ' lists bind to their DataTable directly.
-                BeaverSource.DataSource = BookData.Tables(0).DefaultView
-                BookFondValue.DataSource = BeaverSource
+                FondSource.DataSource = BookData.Tables(0).DefaultView
+                BookFondValue.DataSource = FondSource
                 BookFondValue.SelectedIndex = -1
 
                 ' The ID is not used in mode 1.
@@ -45,8 +45,8 @@ Partial Public Class Form1
                 BookStateValue.SelectedIndex = -1
 
                 BookData = Biblio.BookFillDataset("SELECT FondID, FondName FROM Fond;")
-                BeaverSource.DataSource = BookData.Tables(0).DefaultView
-                BookFondValue.DataSource = BeaverSource
+                FondSource.DataSource = BookData.Tables(0).DefaultView
+                BookFondValue.DataSource = FondSource
                 BookFondValue.SelectedIndex = -1
 
                 RefreshBookTable(2, ID)

@@ -11,7 +11,7 @@ Partial Public Class Form1
         Dim nbligneTotal As Integer = 0
         Dim IsWorking As New List(Of Boolean)
         Dim nbFIni As Integer = 0
-        Dim FinaResult3 As String = ""
+        Dim Summary As String = ""
 
         For I = 1 To 6
             If CntrlExistsIn("Ligne_" & I, PaneauInventaire) Then
@@ -111,19 +111,19 @@ Partial Public Class Form1
                 End If
 
             Next
-            FinaResult3 = "Les Corrections ont été enregistrées." & vbNewLine
+            Summary = "Les Corrections ont été enregistrées." & vbNewLine
             For K = 1 To nbligneTotal
                 If Not String.IsNullOrEmpty(PaneauInventaire.Controls("Ligne_" & K).Text) Then
                     ' Assumes IsWorking holds exactly one entry per non-empty line, in line order,
                     ' so nbFIni advances only on non-empty lines to stay aligned with the second
                     ' pass.
                     If Not (IsWorking.Item(nbFIni)) Then
-                        FinaResult3 = FinaResult3 & "La Ligne " & PaneauInventaire.Controls("Ligne_" & K).Text & " a été ignorée"
+                        Summary = Summary & "La Ligne " & PaneauInventaire.Controls("Ligne_" & K).Text & " a été ignorée"
                     End If
                     nbFIni += 1
                 End If
             Next
-            MsgBox(FinaResult3)
+            MsgBox(Summary)
             ' Runs only after the summary box is closed, because MsgBox is modal.
             CorrectionInventaireToolStripMenuItem_Click(sender, e)
 
@@ -136,9 +136,9 @@ Partial Public Class Form1
     Public Sub SubmitInventory(ByVal sender As Object, ByVal e As System.EventArgs)
         Dim IsWorking As New List(Of Boolean)
         Dim Nbligne As Integer = 0
-        Dim FinaResult3 As String = ""
-        Dim FinaResult4 As String = ""
-        Dim FinaResult5 As Boolean = True
+        Dim AdditionalValue As String = ""
+        Dim FailedLines As String = ""
+        Dim AllFinalized As Boolean = True
         ' The line number of each ticked row, in the order of IsWorking.
         Dim Lignes As New List(Of Object)
 
@@ -184,7 +184,7 @@ Partial Public Class Form1
                     Else
                         If Biblio.FinalizeInventory(1,
                                                     row.Cells(1).Value,
-                                                    FinaResult3) Then
+                                                    AdditionalValue) Then
                             IsWorking.Add(True)
                         Else
                             IsWorking.Add(False)
@@ -194,7 +194,7 @@ Partial Public Class Form1
                 Else
                     If Biblio.FinalizeInventory(1,
                                                     row.Cells(1).Value,
-                                                    FinaResult3) Then
+                                                    AdditionalValue) Then
                         IsWorking.Add(True)
                     Else
                         IsWorking.Add(False)
@@ -203,22 +203,22 @@ Partial Public Class Form1
                 End If
             End If
         Next
-        FinaResult4 = "Les Lignes suivantes n'ont pu être finalisées : " & vbNewLine
+        FailedLines = "Les Lignes suivantes n'ont pu être finalisées : " & vbNewLine
 
         For I = 1 To Nbligne
             If Not IsWorking.Item(I - 1) Then
-                FinaResult5 = False
-                FinaResult4 = FinaResult4 & "Ligne " & Lignes(I - 1) & " , "
+                AllFinalized = False
+                FailedLines = FailedLines & "Ligne " & Lignes(I - 1) & " , "
             End If
         Next
         ' Drops the last two characters of the final " , ". For example, "Ligne 3 , Ligne 5 , "
         ' becomes "Ligne 3 , Ligne 5 ".
-        FinaResult4 = FinaResult4.Substring(0, FinaResult4.Length - 2)
-        FinaResult4 = FinaResult4 & vbNewLine & "L'inventaire ne peut se clotûrer"
+        FailedLines = FailedLines.Substring(0, FailedLines.Length - 2)
+        FailedLines = FailedLines & vbNewLine & "L'inventaire ne peut se clotûrer"
 
         'Finalisation de l'inventaire
-        If FinaResult5 Then
-            If Biblio.FinalizeInventory(2, 0, FinaResult3) Then
+        If AllFinalized Then
+            If Biblio.FinalizeInventory(2, 0, AdditionalValue) Then
                 NouveauLivreToolStripMenuItem.Enabled = True
                 PrincipalNewBook.Enabled = True
                 RendreUnLivreToolStripMenuItem.Enabled = True
@@ -245,7 +245,7 @@ Partial Public Class Form1
             End If
 
         Else
-            MsgBox(FinaResult4)
+            MsgBox(FailedLines)
         End If
     End Sub
 

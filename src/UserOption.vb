@@ -27,7 +27,7 @@ Public Class UserOption
             'Lecture du fichier d'initialisation 
             Dim fs As New FileStream(_filepath, FileMode.Open, FileAccess.Read, FileShare.Read)
             Try
-                Dim add As New SoapFormatter
+                Dim formatter As New SoapFormatter
                 ' A wrong shape raises a SerializationException so it takes the same recovery path
                 ' as a failed deserialization.
                 If Not IsSettingsDocument(fs) Then
@@ -36,14 +36,14 @@ Public Class UserOption
                 ' IsSettingsDocument has read the stream to its end, so the formatter must start
                 ' again from byte 0.
                 fs.Seek(0, SeekOrigin.Begin)
-                Dim stmp As MySettings = CType(add.Deserialize(fs), MySettings)
-                _database = stmp.database
-                _color = stmp.color
-                _colortext = stmp.colortext
-                _gestion = stmp.gestion
-                _gestionloc = stmp.gestionloc
-                _inventory = stmp.inventory
-                _tree = stmp.tree
+                Dim settings As MySettings = CType(formatter.Deserialize(fs), MySettings)
+                _database = settings.database
+                _color = settings.color
+                _colortext = settings.colortext
+                _gestion = settings.gestion
+                _gestionloc = settings.gestionloc
+                _inventory = settings.inventory
+                _tree = settings.tree
             Catch ex As SerializationException
                 MsgBox("Il y a eu un problème lors de la lecture du fichier d'initialisation." & vbCrLf &
                        "L'application va tenter une récupération.")
@@ -52,14 +52,14 @@ Public Class UserOption
                     ' Recovery rereads the raw XML from the start and keeps only the database
                     ' name. Every other option falls back to the application defaults.
                     fs.Seek(0, SeekOrigin.Begin)
-                    Dim baz As String = ""
+                    Dim databaseName As String = ""
                     Dim reader As XmlReader
                     reader = XmlReader.Create(fs)
                     ' When there is no database element, the reader ends up on no element and
                     ' ReadInnerXml returns an empty string. That leads to the default-name prompt.
                     reader.ReadToFollowing("database")
-                    baz = reader.ReadInnerXml
-                    If String.IsNullOrEmpty(baz) Then
+                    databaseName = reader.ReadInnerXml
+                    If String.IsNullOrEmpty(databaseName) Then
                         If MsgBox("Le Nom de la base de donnée n'a pas été trouvé dans le fichier d'initialisation" & vbCrLf &
        "Le nom par défaut d'une base est : " & My.Settings.Database_app & vbCrLf &
        "Voulez-vous utiliser ce nom de base ?", MsgBoxStyle.YesNo) = MsgBoxResult.Yes Then
@@ -79,7 +79,7 @@ Public Class UserOption
                         End If
                     Else
                         MsgBox("Le Nom de la base de donnée a été trouvé." & vbCrLf & "Les autres options sont remises à zéro")
-                        _database = baz
+                        _database = databaseName
                         _color = My.Settings.Color_app.ToArgb
                         _colortext = My.Settings.ColorText_app.ToArgb
                         _gestion = My.Settings.Gestion_app
@@ -275,7 +275,7 @@ Public Class UserOption
     End Function
 
     Public Sub Save()
-        Dim stmp As New MySettings With {
+        Dim settings As New MySettings With {
             .database = _database,
             .color = _color,
             .colortext = _colortext,
@@ -284,10 +284,10 @@ Public Class UserOption
             .inventory = _inventory,
             .tree = _tree
     }
-        Dim add As New SoapFormatter
+        Dim formatter As New SoapFormatter
         'si le fichier existe, il est devient écrasé, pas de doublon.
         Dim fs As New FileStream(_filepath, FileMode.Create, FileAccess.Write, FileShare.None)
-        add.Serialize(fs, stmp)
+        formatter.Serialize(fs, settings)
         fs.Close()
     End Sub
 End Class
