@@ -291,7 +291,7 @@ Public Class Biblio
                         _ValidTable = False
                     End If
                 Catch ex As Exception
-                    Debug.WriteLine(ex.Message.ToString)
+                    Debug.WriteLine(ex.Message)
                 End Try
 
                 Con.Close()
@@ -341,7 +341,7 @@ Public Class Biblio
             Catch ex As Exception
                 ' A failed query only goes to Debug and leaves retour True, so the call number is
                 ' accepted.
-                Debug.WriteLine(ex.Message.ToString)
+                Debug.WriteLine(ex.Message)
             End Try
             Con.Close()
 
@@ -713,7 +713,7 @@ Public Class Biblio
                 cmd.Parameters.Add("@AuthorPic", DbType.String).Value = PicFile
                 cmd.ExecuteNonQuery()
             Catch ex As Exception
-                Debug.WriteLine(ex.Message.ToString)
+                Debug.WriteLine(ex.Message)
             End Try
             Try
                 Dim cmd2 As System.Data.SQLite.SQLiteCommand
@@ -736,7 +736,7 @@ Public Class Biblio
                     cmd2.ExecuteNonQuery()
                 End If
             Catch ex As Exception
-                Debug.WriteLine(ex.Message.ToString)
+                Debug.WriteLine(ex.Message)
             End Try
             Con.Close()
         Else
@@ -763,7 +763,7 @@ Public Class Biblio
                 cmd.Parameters.Add("@ID", DbType.Int32).Value = ID
                 cmd.ExecuteNonQuery()
             Catch ex As Exception
-                Debug.WriteLine(ex.Message.ToString)
+                Debug.WriteLine(ex.Message)
             End Try
             Con.Close()
         End If
@@ -917,7 +917,7 @@ TARDIS:
                 cmd2.Close()
             End If
         Catch ex As Exception
-            Debug.WriteLine(ex.Message.ToString)
+            Debug.WriteLine(ex.Message)
         End Try
 
         Try
@@ -931,7 +931,7 @@ TARDIS:
             GenreID = CInt(cmd2.GetValue(0))
             cmd2.Close()
         Catch ex As Exception
-            Debug.WriteLine(ex.Message.ToString)
+            Debug.WriteLine(ex.Message)
         End Try
 
         Try
@@ -947,7 +947,7 @@ TARDIS:
                 cmd2.Close()
             End If
         Catch ex As Exception
-            Debug.WriteLine(ex.Message.ToString)
+            Debug.WriteLine(ex.Message)
         End Try
 
         Try
@@ -959,7 +959,7 @@ TARDIS:
             EtatID = CInt(cmd2.GetValue(0))
             cmd2.Close()
         Catch ex As Exception
-            Debug.WriteLine(ex.Message.ToString)
+            Debug.WriteLine(ex.Message)
         End Try
 
         Dim tableauCommande As String
@@ -1003,7 +1003,7 @@ TARDIS:
                 cmd3.Parameters.Add("@BookCover", DbType.String).Value = PicFile
                 cmd3.ExecuteNonQuery()
             Catch ex As Exception
-                MsgBox(ex.Message.ToString)
+                MsgBox(ex.Message)
                 Con.Close()
                 Return False
             End Try
@@ -1037,7 +1037,7 @@ TARDIS:
                     cmd2.ExecuteNonQuery()
                 End If
             Catch ex As Exception
-                Debug.WriteLine(ex.Message.ToString)
+                Debug.WriteLine(ex.Message)
             End Try
         Else
             ' An update changes only the Book row and never adds a Moves row, so the book's status
@@ -1086,7 +1086,7 @@ TARDIS:
                 cmd3.Parameters.Add("@BookID", DbType.Int32).Value = ID
                 cmd3.ExecuteNonQuery()
             Catch ex As Exception
-                MsgBox(ex.Message.ToString)
+                MsgBox(ex.Message)
                 Con.Close()
                 Return False
             End Try
@@ -1128,7 +1128,7 @@ TARDIS:
                 End If
             End While
         Catch ex As Exception
-            Debug.WriteLine(ex.Message.ToString)
+            Debug.WriteLine(ex.Message)
             MsgBox("Erreur d'insertion dans la base de données" & vbNewLine & ex.Message)
             Return False
         Finally
@@ -1152,7 +1152,7 @@ TARDIS:
                 cmd.Parameters.Add("@Classe", DbType.String).Value = Classe
                 cmd.ExecuteNonQuery()
             Catch ex As Exception
-                Debug.WriteLine(ex.Message.ToString)
+                Debug.WriteLine(ex.Message)
                 MsgBox("Erreur d'insertion dans la base de données" & vbNewLine & ex.Message)
                 Return False
             Finally
@@ -1179,7 +1179,7 @@ TARDIS:
             cmd.ExecuteNonQuery()
 
         Catch ex As Exception
-            MsgBox("Il y a eu un problème dans la base de données pour valider l'emprunt." & vbNewLine & ex.Message.ToString)
+            MsgBox("Il y a eu un problème dans la base de données pour valider l'emprunt." & vbNewLine & ex.Message)
             Return False
         Finally
             Con.Close()
@@ -1203,7 +1203,7 @@ TARDIS:
             cmd.Parameters.Add("@Date", DbType.String).Value = MyDate
             cmd.ExecuteNonQuery()
         Catch ex As Exception
-            MsgBox("Il y a eu un problème dans la base de données pour valider le retour." & vbNewLine & ex.Message.ToString)
+            MsgBox("Il y a eu un problème dans la base de données pour valider le retour." & vbNewLine & ex.Message)
             Con.Close()
             Return False
         End Try
@@ -1221,7 +1221,7 @@ TARDIS:
                 cmd2.Close()
             End If
         Catch ex As Exception
-            Debug.WriteLine(ex.Message.ToString)
+            Debug.WriteLine(ex.Message)
         End Try
 
         Try
@@ -1233,7 +1233,7 @@ TARDIS:
             EtatID = CInt(cmd2.GetValue(0))
             cmd2.Close()
         Catch ex As Exception
-            Debug.WriteLine(ex.Message.ToString)
+            Debug.WriteLine(ex.Message)
         End Try
 
         Try
@@ -1243,7 +1243,7 @@ TARDIS:
             cmd.Parameters.Add("@BookID", DbType.Int32).Value = BookID
             cmd.ExecuteNonQuery()
         Catch ex As Exception
-            MsgBox("Il y a eu un problème dans la base de données pour la mise à jour de l'Etat du livre" & vbNewLine & ex.Message.ToString)
+            MsgBox("Il y a eu un problème dans la base de données pour la mise à jour de l'Etat du livre" & vbNewLine & ex.Message)
             Con.Close()
             Return False
         End Try
@@ -1298,7 +1298,7 @@ TARDIS:
             cmd.ExecuteNonQuery()
 
         Catch ex As Exception
-            MsgBox("Il y a eu un problème dans la base de données pour valider le retour." & vbNewLine & ex.Message.ToString)
+            MsgBox("Il y a eu un problème dans la base de données pour valider le retour." & vbNewLine & ex.Message)
             Con.Close()
             Return False
         End Try
@@ -1319,7 +1319,7 @@ TARDIS:
             cmd.ExecuteNonQuery()
 
         Catch ex As Exception
-            MsgBox("Il y a eu un problème lors de la mise à jour de cet Emprunteur." & vbNewLine & ex.Message.ToString)
+            MsgBox("Il y a eu un problème lors de la mise à jour de cet Emprunteur." & vbNewLine & ex.Message)
             Return False
         Finally
             Con.Close()
@@ -1474,7 +1474,7 @@ TARDIS:
                         cmd3.ExecuteNonQuery()
 
                     Catch ex As Exception
-                        MsgBox("Il y a eu un problème d'insertion de données dans la base Inventory" & vbNewLine & ex.Message.ToString)
+                        MsgBox("Il y a eu un problème d'insertion de données dans la base Inventory" & vbNewLine & ex.Message)
                         Return False
                     Finally
                         Con.Close()
@@ -1635,7 +1635,7 @@ TARDIS:
                                                 cmd2.Close()
                                             End If
                                         Catch ex As Exception
-                                            Debug.WriteLine(ex.Message.ToString)
+                                            Debug.WriteLine(ex.Message)
                                         Finally
                                             Con.Close()
                                         End Try
@@ -1649,7 +1649,7 @@ TARDIS:
                                             GenreID = CInt(cmd2.GetValue(0))
                                             cmd2.Close()
                                         Catch ex As Exception
-                                            Debug.WriteLine(ex.Message.ToString)
+                                            Debug.WriteLine(ex.Message)
                                         Finally
                                             Con.Close()
                                         End Try
@@ -1694,7 +1694,7 @@ TARDIS:
                                                     cmd2.Close()
                                                 End If
                                             Catch ex As Exception
-                                                Debug.WriteLine(ex.Message.ToString)
+                                                Debug.WriteLine(ex.Message)
                                             Finally
                                                 Con.Close()
                                             End Try
@@ -1708,7 +1708,7 @@ TARDIS:
                                                 StateID = CInt(cmd2.GetValue(0))
                                                 cmd2.Close()
                                             Catch ex As Exception
-                                                Debug.WriteLine(ex.Message.ToString)
+                                                Debug.WriteLine(ex.Message)
                                             Finally
                                                 Con.Close()
                                             End Try
@@ -1940,7 +1940,7 @@ TARDIS:
 
                     Con.Close()
                 Catch ex As Exception
-                    MsgBox(ex.Message.ToString)
+                    MsgBox(ex.Message)
                     Con.Close()
                     Return False
 

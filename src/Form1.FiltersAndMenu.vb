@@ -1,5 +1,4 @@
 Imports System.Data.SQLite
-Imports System.Collections.Specialized
 
 Partial Public Class Form1
     Inherits Form
@@ -541,7 +540,6 @@ Partial Public Class Form1
     ''' </summary>
     Private Sub CheckChanges(sender As Object, e As DataGridViewCellEventArgs) 'For Dewey
         Dim dgv As DataGridView = sender
-        Dim tripwire As Boolean = False
         ' Not read again below. Building it on TableauDataAdapter lets the adapter's Update
         ' generate the INSERT, UPDATE and DELETE commands for the Dewey table, so it must exist
         ' before Update is called in this method.
@@ -562,8 +560,7 @@ Partial Public Class Form1
                 ' Edits to other columns of a default row skip this block and are saved, matching
                 ' the message that definitions stay editable.
                 If Not changedRow(1, DataRowVersion.Current) = changedRow(1, DataRowVersion.Original) Then
-                    Dim Default2 As StringCollection = My.Settings.Dewey_app
-                    For Each str As String In Default2
+                    For Each str As String In My.Settings.Dewey_app
                         ' A value is protected when any entry of Dewey_app contains its original
                         ' text anywhere, not only when it equals an entry. For example, an entry
                         ' holding 512.123 also protects 512. The original version is tested
@@ -578,8 +575,7 @@ Partial Public Class Form1
                     Next
                     ' Dewey2_app gets the same substring rule. A code listed in either collection
                     ' cannot have its value changed.
-                    Dim Default3 As StringCollection = My.Settings.Dewey2_app
-                    For Each str As String In Default3
+                    For Each str As String In My.Settings.Dewey2_app
                         If str.Contains(changedRow(1, DataRowVersion.Original)) Then
                             MsgBox("Les Valeurs par défaut de la colonne Value ne peuvent être modifiées." & vbCrLf _
                                    & "Vous pouvez néanmoins éditer la définition de cette valeur")
@@ -628,8 +624,7 @@ Partial Public Class Form1
     ''' substring rule in either default collection.
     ''' </summary>
     Private Sub CheckDelete(sender As Object, e As DataGridViewRowCancelEventArgs) ' For Dewey
-        Dim Default2 As StringCollection = My.Settings.Dewey_app
-        For Each str As String In Default2
+        For Each str As String In My.Settings.Dewey_app
             ' Setting e.Cancel keeps the row in both the grid and the table. The first match in
             ' either list cancels and exits.
             If str.Contains(e.Row.Cells(1).Value) Then
@@ -639,8 +634,7 @@ Partial Public Class Form1
                 Exit Sub
             End If
         Next
-        Dim Default3 As StringCollection = My.Settings.Dewey2_app
-        For Each str As String In Default3
+        For Each str As String In My.Settings.Dewey2_app
             If str.Contains(e.Row.Cells(1).Value) Then
                 MsgBox("Les Valeurs par défaut de la table [Dewey] ne peuvent être supprimées." & vbCrLf _
                        & "Vous pouvez néanmoins éditer la définition de cette valeur")

@@ -149,7 +149,7 @@ Préparez du papier dans l'imprimante", vbYesNo) = vbYes Then
                 ' In the single-range cases both boxes are new, unchecked CheckBoxes, so both
                 ' flags reach LaunchInventory as False and the range travels only in FromEm/ToEm
                 ' or FromCot/ToCot. Only "Les Deux" passes the user's real Emchk/Cotchk state.
-                If Not Biblio.LaunchInventory(Me.InventorySelectedStatus, Me.InventorySelectedFond, InventoryMultiAuthorBoolean, CStr(FromEm), CStr(ToEm), FromCot, ToCot, EmplacementChecked.Checked, CotationChecked.Checked) Then
+                If Not Biblio.LaunchInventory(Me.InventorySelectedStatus, Me.InventorySelectedFond, InventoryMultiAuthorBoolean, FromEm, ToEm, FromCot, ToCot, EmplacementChecked.Checked, CotationChecked.Checked) Then
                     MsgBox("Il y a eu une erreur lors de l'initialisation.")
                     Me.NouveauLivreToolStripMenuItem.Enabled = True
                     Me.PrincipalNewBook.Enabled = True

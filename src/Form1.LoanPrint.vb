@@ -172,7 +172,7 @@ Partial Public Class Form1
         ' even, which gives 182.
         Dim rectEmprunteurInfo As New Rectangle(
             Convert.ToInt32(lngMarginLeft),
-            Convert.ToInt32(rectEmpruntInfo.Bottom) + 100,
+            rectEmpruntInfo.Bottom + 100,
             Convert.ToInt32(lngRealWidth),
             Convert.ToInt32(lngRealHeight / 6))
         ' This box holds the wrapped state detail text, level with its label at Top + 195. For A4
@@ -187,14 +187,14 @@ Partial Public Class Form1
         ' which CInt rounds to 324.
         Dim rectSignatureAnim As New Rectangle(
             Convert.ToInt32(lngMarginLeft),
-            Convert.ToInt32(rectEmprunteurInfo.Bottom) + 50,
+            rectEmprunteurInfo.Bottom + 50,
             CInt((Convert.ToInt32(lngRealWidth) - 100) / 2),
             Convert.ToInt32(lngRealHeight / 12))
         ' This box starts after the first box and the gap of 100. For A4 that is 40 + 323.5 + 100
         ' = 463.5, which rounds to 464.
         Dim rectSignatureEmp As New Rectangle(
             CInt(Convert.ToInt32(lngMarginLeft) + ((Convert.ToInt32(lngRealWidth) - 100) / 2) + 100),
-            Convert.ToInt32(rectEmprunteurInfo.Bottom) + 50,
+            rectEmprunteurInfo.Bottom + 50,
             CInt((Convert.ToInt32(lngRealWidth) - 100) / 2),
             Convert.ToInt32(lngRealHeight / 12))
 
@@ -233,59 +233,59 @@ Partial Public Class Form1
         Dim BorrowedBookTitleWidth As Single = e.Graphics.MeasureString(BorrowedBookTitleLabel.Text, fntBorrow).Width
         ' Labels end at the quarter line and values start there. The second column uses the
         ' three-quarter line. Rows are 35 apart, starting at Top + 20.
-        e.Graphics.DrawString(BorrowedBookTitleLabel.Text, fntBorrow, Brushes.Black, CSng(rectEmpruntInfo.Left + (rectEmpruntInfo.Width / 4) - BorrowedBookTitleWidth), CInt(rectEmpruntInfo.Top + 20))
-        e.Graphics.DrawString(BorrowedBookTitleValue.Text, fntBorrowItalics, Brushes.Black, CSng(rectEmpruntInfo.Left + (rectEmpruntInfo.Width / 4)), CInt(rectEmpruntInfo.Top + 20))
+        e.Graphics.DrawString(BorrowedBookTitleLabel.Text, fntBorrow, Brushes.Black, CSng(rectEmpruntInfo.Left + (rectEmpruntInfo.Width / 4) - BorrowedBookTitleWidth), rectEmpruntInfo.Top + 20)
+        e.Graphics.DrawString(BorrowedBookTitleValue.Text, fntBorrowItalics, Brushes.Black, CSng(rectEmpruntInfo.Left + (rectEmpruntInfo.Width / 4)), rectEmpruntInfo.Top + 20)
 
         Dim BorrowedBookAuthorWidth As Single = e.Graphics.MeasureString(BorrowedBookAuthorLabel.Text, fntBorrow).Width
-        e.Graphics.DrawString(BorrowedBookAuthorLabel.Text, fntBorrow, Brushes.Black, CSng(rectEmpruntInfo.Left + (rectEmpruntInfo.Width / 4) - BorrowedBookAuthorWidth), CInt(rectEmpruntInfo.Top + 55))
-        e.Graphics.DrawString(BorrowedBookAuthorValue.Text, fntBorrowItalics, Brushes.Black, CSng(rectEmpruntInfo.Left + (rectEmpruntInfo.Width / 4)), CInt(rectEmpruntInfo.Top + 55))
+        e.Graphics.DrawString(BorrowedBookAuthorLabel.Text, fntBorrow, Brushes.Black, CSng(rectEmpruntInfo.Left + (rectEmpruntInfo.Width / 4) - BorrowedBookAuthorWidth), rectEmpruntInfo.Top + 55)
+        e.Graphics.DrawString(BorrowedBookAuthorValue.Text, fntBorrowItalics, Brushes.Black, CSng(rectEmpruntInfo.Left + (rectEmpruntInfo.Width / 4)), rectEmpruntInfo.Top + 55)
 
         Dim BorrowedBookEditorWidth As Single = e.Graphics.MeasureString(BorrowedBookEditorLabel.Text, fntBorrow).Width
-        e.Graphics.DrawString(BorrowedBookEditorLabel.Text, fntBorrow, Brushes.Black, CSng(rectEmpruntInfo.Left + (rectEmpruntInfo.Width / 4) - BorrowedBookEditorWidth), CInt(rectEmpruntInfo.Top + 90))
-        e.Graphics.DrawString(BorrowedBookEditorValue.Text, fntBorrowItalics, Brushes.Black, CSng(rectEmpruntInfo.Left + (rectEmpruntInfo.Width / 4)), CInt(rectEmpruntInfo.Top + 90))
+        e.Graphics.DrawString(BorrowedBookEditorLabel.Text, fntBorrow, Brushes.Black, CSng(rectEmpruntInfo.Left + (rectEmpruntInfo.Width / 4) - BorrowedBookEditorWidth), rectEmpruntInfo.Top + 90)
+        e.Graphics.DrawString(BorrowedBookEditorValue.Text, fntBorrowItalics, Brushes.Black, CSng(rectEmpruntInfo.Left + (rectEmpruntInfo.Width / 4)), rectEmpruntInfo.Top + 90)
 
         Dim BorrowedBookGenreWidth As Single = e.Graphics.MeasureString(BorrowedBookGenreLabel.Text, fntBorrow).Width
-        e.Graphics.DrawString(BorrowedBookGenreLabel.Text, fntBorrow, Brushes.Black, CSng(rectEmpruntInfo.Left + (rectEmpruntInfo.Width / 4 * 3) - BorrowedBookGenreWidth), CInt(rectEmpruntInfo.Top + 90))
-        e.Graphics.DrawString(BorrowedBookGenreValue.Text, fntBorrowItalics, Brushes.Black, CSng(rectEmpruntInfo.Left + (rectEmpruntInfo.Width / 4 * 3)), CInt(rectEmpruntInfo.Top + 90))
+        e.Graphics.DrawString(BorrowedBookGenreLabel.Text, fntBorrow, Brushes.Black, CSng(rectEmpruntInfo.Left + (rectEmpruntInfo.Width / 4 * 3) - BorrowedBookGenreWidth), rectEmpruntInfo.Top + 90)
+        e.Graphics.DrawString(BorrowedBookGenreValue.Text, fntBorrowItalics, Brushes.Black, CSng(rectEmpruntInfo.Left + (rectEmpruntInfo.Width / 4 * 3)), rectEmpruntInfo.Top + 90)
 
         Dim BorrowedBookLocWidth As Single = e.Graphics.MeasureString(BorrowedBookLocLabel.Text, fntBorrow).Width
-        e.Graphics.DrawString(BorrowedBookLocLabel.Text, fntBorrow, Brushes.Black, CSng(rectEmpruntInfo.Left + (rectEmpruntInfo.Width / 4) - BorrowedBookLocWidth), CInt(rectEmpruntInfo.Top + 125))
-        e.Graphics.DrawString(BorrowedBookLocValue.Text, fntBorrowItalics, Brushes.Black, CSng(rectEmpruntInfo.Left + (rectEmpruntInfo.Width / 4)), CInt(rectEmpruntInfo.Top + 125))
+        e.Graphics.DrawString(BorrowedBookLocLabel.Text, fntBorrow, Brushes.Black, CSng(rectEmpruntInfo.Left + (rectEmpruntInfo.Width / 4) - BorrowedBookLocWidth), rectEmpruntInfo.Top + 125)
+        e.Graphics.DrawString(BorrowedBookLocValue.Text, fntBorrowItalics, Brushes.Black, CSng(rectEmpruntInfo.Left + (rectEmpruntInfo.Width / 4)), rectEmpruntInfo.Top + 125)
 
         Dim BorrowedBookDeweyWidth As Single = e.Graphics.MeasureString(BorrowedBookDeweyLabel.Text, fntBorrow).Width
-        e.Graphics.DrawString(BorrowedBookDeweyLabel.Text, fntBorrow, Brushes.Black, CSng(rectEmpruntInfo.Left + (rectEmpruntInfo.Width / 4 * 3) - BorrowedBookDeweyWidth), CInt(rectEmpruntInfo.Top + 125))
-        e.Graphics.DrawString(BorrowedBookDeweyValue.Text, fntBorrowItalics, Brushes.Black, CSng(rectEmpruntInfo.Left + (rectEmpruntInfo.Width / 4 * 3)), CInt(rectEmpruntInfo.Top + 125))
+        e.Graphics.DrawString(BorrowedBookDeweyLabel.Text, fntBorrow, Brushes.Black, CSng(rectEmpruntInfo.Left + (rectEmpruntInfo.Width / 4 * 3) - BorrowedBookDeweyWidth), rectEmpruntInfo.Top + 125)
+        e.Graphics.DrawString(BorrowedBookDeweyValue.Text, fntBorrowItalics, Brushes.Black, CSng(rectEmpruntInfo.Left + (rectEmpruntInfo.Width / 4 * 3)), rectEmpruntInfo.Top + 125)
 
         Dim BorrowedBookStateWidth As Single = e.Graphics.MeasureString(BorrowedBookStateLabel.Text, fntBorrow).Width
-        e.Graphics.DrawString(BorrowedBookStateLabel.Text, fntBorrow, Brushes.Black, CSng(rectEmpruntInfo.Left + (rectEmpruntInfo.Width / 4) - BorrowedBookStateWidth), CInt(rectEmpruntInfo.Top + 160))
-        e.Graphics.DrawString(BorrowedBookStateValue.Text, fntBorrowItalics, Brushes.Black, CSng(rectEmpruntInfo.Left + (rectEmpruntInfo.Width / 4)), CInt(rectEmpruntInfo.Top + 160))
+        e.Graphics.DrawString(BorrowedBookStateLabel.Text, fntBorrow, Brushes.Black, CSng(rectEmpruntInfo.Left + (rectEmpruntInfo.Width / 4) - BorrowedBookStateWidth), rectEmpruntInfo.Top + 160)
+        e.Graphics.DrawString(BorrowedBookStateValue.Text, fntBorrowItalics, Brushes.Black, CSng(rectEmpruntInfo.Left + (rectEmpruntInfo.Width / 4)), rectEmpruntInfo.Top + 160)
 
         Dim BorrowedBookStateDetailWidth As Single = e.Graphics.MeasureString(BorrowedBookStateDetailLabel.Text, fntBorrow).Width
-        e.Graphics.DrawString(BorrowedBookStateDetailLabel.Text, fntBorrow, Brushes.Black, CSng(rectEmpruntInfo.Left + (rectEmpruntInfo.Width / 4) - BorrowedBookStateDetailWidth), CInt(rectEmpruntInfo.Top + 195))
+        e.Graphics.DrawString(BorrowedBookStateDetailLabel.Text, fntBorrow, Brushes.Black, CSng(rectEmpruntInfo.Left + (rectEmpruntInfo.Width / 4) - BorrowedBookStateDetailWidth), rectEmpruntInfo.Top + 195)
         e.Graphics.DrawString(BorrowedBookStateDetailValue.Text, fntBorrowItalics, Brushes.Black, rectEmpruntTitle)
 
         Dim BorrowedBookRefWidth As Single = e.Graphics.MeasureString(BorrowedBookRefLabel.Text, fntBorrow).Width
-        e.Graphics.DrawString(BorrowedBookRefLabel.Text, fntBorrow, Brushes.Black, CSng(rectEmpruntInfo.Left + (rectEmpruntInfo.Width / 4 * 3) - BorrowedBookRefWidth), CInt(rectEmpruntInfo.Top + 160))
-        e.Graphics.DrawString(BorrowedBookRefValue.Text, fntBorrowItalics, Brushes.Black, CSng(rectEmpruntInfo.Left + (rectEmpruntInfo.Width / 4 * 3)), CInt(rectEmpruntInfo.Top + 160))
+        e.Graphics.DrawString(BorrowedBookRefLabel.Text, fntBorrow, Brushes.Black, CSng(rectEmpruntInfo.Left + (rectEmpruntInfo.Width / 4 * 3) - BorrowedBookRefWidth), rectEmpruntInfo.Top + 160)
+        e.Graphics.DrawString(BorrowedBookRefValue.Text, fntBorrowItalics, Brushes.Black, CSng(rectEmpruntInfo.Left + (rectEmpruntInfo.Width / 4 * 3)), rectEmpruntInfo.Top + 160)
 
         e.Graphics.DrawRectangle(Pens.Black, rectEmprunteurInfo)
         Dim BorrowerLabelWidth As Single = e.Graphics.MeasureString(BorrowerLabel.Text, fntBorrow).Width
-        e.Graphics.DrawString(BorrowerLabel.Text, fntBorrow, Brushes.Black, CSng(rectEmprunteurInfo.Left + (rectEmprunteurInfo.Width / 4) - BorrowerLabelWidth), CInt(rectEmprunteurInfo.Top + 20))
+        e.Graphics.DrawString(BorrowerLabel.Text, fntBorrow, Brushes.Black, CSng(rectEmprunteurInfo.Left + (rectEmprunteurInfo.Width / 4) - BorrowerLabelWidth), rectEmprunteurInfo.Top + 20)
         ' This uses the same placeholder test as the ID line, so the name and the ID always come
         ' from the same combo.
         If BorrowerValue.Text = "Choisir ou Trouver un Emprunteur" Then
-            e.Graphics.DrawString(BorrowerPseudoValue.Text, fntBorrowItalics, Brushes.Black, CSng(rectEmprunteurInfo.Left + (rectEmprunteurInfo.Width / 4)), CInt(rectEmprunteurInfo.Top + 20))
+            e.Graphics.DrawString(BorrowerPseudoValue.Text, fntBorrowItalics, Brushes.Black, CSng(rectEmprunteurInfo.Left + (rectEmprunteurInfo.Width / 4)), rectEmprunteurInfo.Top + 20)
         Else
-            e.Graphics.DrawString(BorrowerValue.Text, fntBorrowItalics, Brushes.Black, CSng(rectEmprunteurInfo.Left + (rectEmprunteurInfo.Width / 4)), CInt(rectEmprunteurInfo.Top + 20))
+            e.Graphics.DrawString(BorrowerValue.Text, fntBorrowItalics, Brushes.Black, CSng(rectEmprunteurInfo.Left + (rectEmprunteurInfo.Width / 4)), rectEmprunteurInfo.Top + 20)
         End If
 
         Dim BorrowerRoleLabelWidth As Single = e.Graphics.MeasureString(BorrowerRoleLabel.Text, fntBorrow).Width
-        e.Graphics.DrawString(BorrowerRoleLabel.Text, fntBorrow, Brushes.Black, CSng(rectEmprunteurInfo.Left + (rectEmprunteurInfo.Width / 4) - BorrowerRoleLabelWidth), CInt(rectEmprunteurInfo.Top + 55))
-        e.Graphics.DrawString(BorrowerRoleValue.Text, fntBorrowItalics, Brushes.Black, CSng(rectEmprunteurInfo.Left + (rectEmprunteurInfo.Width / 4)), CInt(rectEmprunteurInfo.Top + 55))
+        e.Graphics.DrawString(BorrowerRoleLabel.Text, fntBorrow, Brushes.Black, CSng(rectEmprunteurInfo.Left + (rectEmprunteurInfo.Width / 4) - BorrowerRoleLabelWidth), rectEmprunteurInfo.Top + 55)
+        e.Graphics.DrawString(BorrowerRoleValue.Text, fntBorrowItalics, Brushes.Black, CSng(rectEmprunteurInfo.Left + (rectEmprunteurInfo.Width / 4)), rectEmprunteurInfo.Top + 55)
 
         Dim BorrowerClassLabelWidth As Single = e.Graphics.MeasureString(BorrowerClassLabel.Text, fntBorrow).Width
-        e.Graphics.DrawString(BorrowerClassLabel.Text, fntBorrow, Brushes.Black, CSng(rectEmprunteurInfo.Left + (rectEmprunteurInfo.Width / 4) - BorrowerClassLabelWidth), CInt(rectEmprunteurInfo.Top + 90))
-        e.Graphics.DrawString(BorrowerClassValue.Text, fntBorrowItalics, Brushes.Black, CSng(rectEmprunteurInfo.Left + (rectEmprunteurInfo.Width / 4)), CInt(rectEmprunteurInfo.Top + 90))
+        e.Graphics.DrawString(BorrowerClassLabel.Text, fntBorrow, Brushes.Black, CSng(rectEmprunteurInfo.Left + (rectEmprunteurInfo.Width / 4) - BorrowerClassLabelWidth), rectEmprunteurInfo.Top + 90)
+        e.Graphics.DrawString(BorrowerClassValue.Text, fntBorrowItalics, Brushes.Black, CSng(rectEmprunteurInfo.Left + (rectEmprunteurInfo.Width / 4)), rectEmprunteurInfo.Top + 90)
 
         e.Graphics.DrawRectangle(Pens.Black, rectSignatureAnim)
         e.Graphics.DrawRectangle(Pens.Black, rectSignatureEmp)

@@ -339,9 +339,9 @@ Partial Public Class Form1
 #End Region
 
     Private Sub OnlyNumber_KeyPress(ByVal sender As Object, ByVal e As KeyPressEventArgs)
-        ' Only backspace (8) and the digits '0' to '9' (48 to 57) get through. Text set in code or
+        ' Only backspace and the digits '0' to '9' (48 to 57) get through. Text set in code or
         ' pasted from the context menu does not pass through this handler.
-        If Not Asc(e.KeyChar) = 8 Then
+        If Not Asc(e.KeyChar) = Keys.Back Then
             If Asc(e.KeyChar) < 48 Or Asc(e.KeyChar) > 57 Then
                 e.Handled = True
             End If

@@ -233,7 +233,7 @@ Partial Public Class Form1
                         ' digit, so a short book ID can be searched directly. Other entries under
                         ' 3 characters are refused.
                         If SearchField.Text.Length < 3 And Not SearchField.Text Like ("#") And Not SearchField.Text Like ("##") Then
-                            MsgBox("Il faut 3 charactères au minimum pour lancer une recherche" & Chr(13) & Chr(10) & "ou un identifiant de Livre")
+                            MsgBox("Il faut 3 charactères au minimum pour lancer une recherche" & vbCrLf & "ou un identifiant de Livre")
                             Exit Sub
                         End If
 
@@ -339,7 +339,7 @@ Partial Public Class Form1
 
                         ' A text made only of short words adds no fragment, and leaves no query to run.
                         If ParameterCount = 0 Then
-                            MsgBox("Il faut 3 charactères au minimum pour lancer une recherche" & Chr(13) & Chr(10) & "ou un identifiant de Livre")
+                            MsgBox("Il faut 3 charactères au minimum pour lancer une recherche" & vbCrLf & "ou un identifiant de Livre")
                             LoadingPic.Visible = False
                             Exit Sub
                         End If
