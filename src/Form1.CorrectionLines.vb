@@ -257,8 +257,8 @@ Partial Public Class Form1
 
         ' The line state holds this line's own controls, so the handler receives them directly
         ' without looking them up by name.
-        Dim LineState As New InventoryLineState(Nothing) With {.SecondInventoryIdTextBox = InventoryTextBoxNum, .SecondInventoryCombo = InventoryComboBox, .SecondControlIndex = Ligne, .SecondResultBox = InventoryTextBox, .InventoryOwnerSecond = Me}
-        AddHandler InventoryTextBoxNum.KeyUp, AddressOf LineState.OnSecondInventoryIdKeyUp
+        Dim LineState As New InventoryLineState(Nothing) With {.InventoryIdTextBox = InventoryTextBoxNum, .InventoryCombo = InventoryComboBox, .ControlIndex = Ligne, .ResultBox = InventoryTextBox, .InventoryOwner = Me}
+        AddHandler InventoryTextBoxNum.KeyUp, AddressOf LineState.OnInventoryIdKeyUp
 
         If Ligne < 6 Then
             ButtonAdd = New Button

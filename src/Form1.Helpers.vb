@@ -282,22 +282,22 @@ Partial Public Class Form1
     End Class
 
     ''' <summary>
-    ''' Same rules as InventoryIdKeyHandler, but for the second inventory line. InventoryOwnerSecond
-    ''' is not copied by the constructor.
+    ''' Same rules as InventoryIdKeyHandler, for each line that InventoryCorrectionAddLine adds.
+    ''' InventoryOwner is not copied by the constructor.
     ''' </summary>
     Friend NotInheritable Class InventoryLineState
-        Public SecondInventoryIdTextBox As TextBox
-        Public SecondInventoryCombo As ComboBox
-        Public SecondControlIndex As Integer
-        Public SecondResultBox As TextBox
-        Public InventoryOwnerSecond As Form1
+        Public InventoryIdTextBox As TextBox
+        Public InventoryCombo As ComboBox
+        Public ControlIndex As Integer
+        Public ResultBox As TextBox
+        Public InventoryOwner As Form1
 
         Public Sub New(other As InventoryLineState)
             If other IsNot Nothing Then
-                SecondInventoryIdTextBox = other.SecondInventoryIdTextBox
-                SecondInventoryCombo = other.SecondInventoryCombo
-                SecondControlIndex = other.SecondControlIndex
-                SecondResultBox = other.SecondResultBox
+                InventoryIdTextBox = other.InventoryIdTextBox
+                InventoryCombo = other.InventoryCombo
+                ControlIndex = other.ControlIndex
+                ResultBox = other.ResultBox
             End If
         End Sub
 
@@ -305,38 +305,38 @@ Partial Public Class Form1
         ''' Hooked to KeyUp, which fires after the keystroke has changed Text, so the check sees the
         ''' current content.
         ''' </summary>
-        Friend Sub OnSecondInventoryIdKeyUp(sender As Object, e As KeyEventArgs)
-            ValidateSecondInventoryIdEntry()
+        Friend Sub OnInventoryIdKeyUp(sender As Object, e As KeyEventArgs)
+            ValidateInventoryIdEntry()
         End Sub
 
-        Friend Sub ValidateSecondInventoryIdEntry()
-            If Not String.IsNullOrEmpty(SecondInventoryIdTextBox.Text) Then
-                InventoryOwnerSecond.BookData = InventoryOwnerSecond.Biblio.BookFillDataset("SELECT InventoryID FROM Inventory")
-                For Each row As DataRow In InventoryOwnerSecond.BookData.Tables(0).Rows
-                    If SecondInventoryIdTextBox.Text = row("InventoryID") Then
-                        SecondInventoryCombo.Enabled = True
+        Friend Sub ValidateInventoryIdEntry()
+            If Not String.IsNullOrEmpty(InventoryIdTextBox.Text) Then
+                InventoryOwner.BookData = InventoryOwner.Biblio.BookFillDataset("SELECT InventoryID FROM Inventory")
+                For Each row As DataRow In InventoryOwner.BookData.Tables(0).Rows
+                    If InventoryIdTextBox.Text = row("InventoryID") Then
+                        InventoryCombo.Enabled = True
                         Return
                     End If
                 Next
-                If InventoryOwnerSecond.CntrlExistsIn("CotationButton_" & SecondControlIndex, InventoryOwnerSecond.PaneauInventaire) Then InventoryOwnerSecond.PaneauInventaire.Controls("CotationButton_" & SecondControlIndex).Dispose()
-                If InventoryOwnerSecond.CntrlExistsIn("AncienValue_" & SecondControlIndex, InventoryOwnerSecond.PaneauInventaire) Then
-                    InventoryOwnerSecond.PaneauInventaire.Controls("Ancien_" & SecondControlIndex)?.Dispose()
-                    InventoryOwnerSecond.PaneauInventaire.Controls("New_" & SecondControlIndex)?.Dispose()
-                    InventoryOwnerSecond.PaneauInventaire.Controls("AncienValue_" & SecondControlIndex)?.Dispose()
-                    InventoryOwnerSecond.PaneauInventaire.Controls("NewValue_" & SecondControlIndex)?.Dispose()
+                If InventoryOwner.CntrlExistsIn("CotationButton_" & ControlIndex, InventoryOwner.PaneauInventaire) Then InventoryOwner.PaneauInventaire.Controls("CotationButton_" & ControlIndex).Dispose()
+                If InventoryOwner.CntrlExistsIn("AncienValue_" & ControlIndex, InventoryOwner.PaneauInventaire) Then
+                    InventoryOwner.PaneauInventaire.Controls("Ancien_" & ControlIndex)?.Dispose()
+                    InventoryOwner.PaneauInventaire.Controls("New_" & ControlIndex)?.Dispose()
+                    InventoryOwner.PaneauInventaire.Controls("AncienValue_" & ControlIndex)?.Dispose()
+                    InventoryOwner.PaneauInventaire.Controls("NewValue_" & ControlIndex)?.Dispose()
                 End If
-                SecondInventoryCombo.Enabled = False
-                SecondResultBox.Visible = True
+                InventoryCombo.Enabled = False
+                ResultBox.Visible = True
             Else
-                If InventoryOwnerSecond.CntrlExistsIn("CotationButton_" & SecondControlIndex, InventoryOwnerSecond.PaneauInventaire) Then InventoryOwnerSecond.PaneauInventaire.Controls("CotationButton_" & SecondControlIndex).Dispose()
-                If InventoryOwnerSecond.CntrlExistsIn("AncienValue_" & SecondControlIndex, InventoryOwnerSecond.PaneauInventaire) Then
-                    InventoryOwnerSecond.PaneauInventaire.Controls("Ancien_" & SecondControlIndex)?.Dispose()
-                    InventoryOwnerSecond.PaneauInventaire.Controls("New_" & SecondControlIndex)?.Dispose()
-                    InventoryOwnerSecond.PaneauInventaire.Controls("AncienValue_" & SecondControlIndex)?.Dispose()
-                    InventoryOwnerSecond.PaneauInventaire.Controls("NewValue_" & SecondControlIndex)?.Dispose()
+                If InventoryOwner.CntrlExistsIn("CotationButton_" & ControlIndex, InventoryOwner.PaneauInventaire) Then InventoryOwner.PaneauInventaire.Controls("CotationButton_" & ControlIndex).Dispose()
+                If InventoryOwner.CntrlExistsIn("AncienValue_" & ControlIndex, InventoryOwner.PaneauInventaire) Then
+                    InventoryOwner.PaneauInventaire.Controls("Ancien_" & ControlIndex)?.Dispose()
+                    InventoryOwner.PaneauInventaire.Controls("New_" & ControlIndex)?.Dispose()
+                    InventoryOwner.PaneauInventaire.Controls("AncienValue_" & ControlIndex)?.Dispose()
+                    InventoryOwner.PaneauInventaire.Controls("NewValue_" & ControlIndex)?.Dispose()
                 End If
-                SecondInventoryCombo.Enabled = False
-                SecondResultBox.Visible = True
+                InventoryCombo.Enabled = False
+                ResultBox.Visible = True
             End If
         End Sub
     End Class
