@@ -250,13 +250,13 @@ As System.Drawing.Drawing2D.GraphicsPath
     <System.Diagnostics.DebuggerStepThrough()> _
     Private Sub InitializeComponent()
         Me.MenuStrip1 = New System.Windows.Forms.MenuStrip()
-        Me.ActionsToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
+        Me.FichierToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
         Me.RenommerBaseToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
         Me.ImporterBaseStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
         Me.ExporterBaseToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
         Me.ToolStripSeparator1 = New System.Windows.Forms.ToolStripSeparator()
         Me.FermerToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
-        Me.ActionsToolStripMenuItem1 = New System.Windows.Forms.ToolStripMenuItem()
+        Me.ActionsToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
         Me.NouveauLivreToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
         Me.NouvelAuteurToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
         Me.NouvelEmprunteurToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
@@ -287,19 +287,19 @@ As System.Drawing.Drawing2D.GraphicsPath
         'MenuStrip1
         '
         Me.MenuStrip1.BackColor = System.Drawing.Color.Gray
-        Me.MenuStrip1.Items.AddRange(New System.Windows.Forms.ToolStripItem() {Me.ActionsToolStripMenuItem, Me.ActionsToolStripMenuItem1, Me.InventaireToolStripMenuItem, Me.VueToolStripMenuItem, Me.AideToolStripMenuItem})
+        Me.MenuStrip1.Items.AddRange(New System.Windows.Forms.ToolStripItem() {Me.FichierToolStripMenuItem, Me.ActionsToolStripMenuItem, Me.InventaireToolStripMenuItem, Me.VueToolStripMenuItem, Me.AideToolStripMenuItem})
         Me.MenuStrip1.Location = New System.Drawing.Point(0, 0)
         Me.MenuStrip1.Name = "MenuStrip1"
         Me.MenuStrip1.Size = New System.Drawing.Size(1008, 24)
         Me.MenuStrip1.TabIndex = 0
         Me.MenuStrip1.Text = "MenuStrip1"
         '
-        'ActionsToolStripMenuItem
+        'FichierToolStripMenuItem
         '
-        Me.ActionsToolStripMenuItem.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.RenommerBaseToolStripMenuItem, Me.ImporterBaseStripMenuItem, Me.ExporterBaseToolStripMenuItem, Me.ToolStripSeparator1, Me.FermerToolStripMenuItem})
-        Me.ActionsToolStripMenuItem.Name = "ActionsToolStripMenuItem"
-        Me.ActionsToolStripMenuItem.Size = New System.Drawing.Size(54, 20)
-        Me.ActionsToolStripMenuItem.Text = "Fichier"
+        Me.FichierToolStripMenuItem.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.RenommerBaseToolStripMenuItem, Me.ImporterBaseStripMenuItem, Me.ExporterBaseToolStripMenuItem, Me.ToolStripSeparator1, Me.FermerToolStripMenuItem})
+        Me.FichierToolStripMenuItem.Name = "FichierToolStripMenuItem"
+        Me.FichierToolStripMenuItem.Size = New System.Drawing.Size(54, 20)
+        Me.FichierToolStripMenuItem.Text = "Fichier"
         '
         'RenommerBaseToolStripMenuItem
         '
@@ -330,12 +330,12 @@ As System.Drawing.Drawing2D.GraphicsPath
         Me.FermerToolStripMenuItem.Size = New System.Drawing.Size(160, 22)
         Me.FermerToolStripMenuItem.Text = "Fermer"
         '
-        'ActionsToolStripMenuItem1
+        'ActionsToolStripMenuItem
         '
-        Me.ActionsToolStripMenuItem1.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.NouveauLivreToolStripMenuItem, Me.NouvelAuteurToolStripMenuItem, Me.NouvelEmprunteurToolStripMenuItem, Me.ToolStripSeparator2, Me.ChercherLivreToolStripMenuItem, Me.ToolStripSeparator3, Me.EmprunterUnLivreToolStripMenuItem, Me.RendreUnLivreToolStripMenuItem})
-        Me.ActionsToolStripMenuItem1.Name = "ActionsToolStripMenuItem1"
-        Me.ActionsToolStripMenuItem1.Size = New System.Drawing.Size(59, 20)
-        Me.ActionsToolStripMenuItem1.Text = "Actions"
+        Me.ActionsToolStripMenuItem.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.NouveauLivreToolStripMenuItem, Me.NouvelAuteurToolStripMenuItem, Me.NouvelEmprunteurToolStripMenuItem, Me.ToolStripSeparator2, Me.ChercherLivreToolStripMenuItem, Me.ToolStripSeparator3, Me.EmprunterUnLivreToolStripMenuItem, Me.RendreUnLivreToolStripMenuItem})
+        Me.ActionsToolStripMenuItem.Name = "ActionsToolStripMenuItem"
+        Me.ActionsToolStripMenuItem.Size = New System.Drawing.Size(59, 20)
+        Me.ActionsToolStripMenuItem.Text = "Actions"
         '
         'NouveauLivreToolStripMenuItem
         '

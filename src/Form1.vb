@@ -114,11 +114,11 @@ Partial Public Class Form1
     ''' Menu items are WithEvents so their Click handlers can be wired with Handles clauses.
     ''' </summary>
     Friend WithEvents MenuStrip1 As MenuStrip
-    Friend WithEvents ActionsToolStripMenuItem As ToolStripMenuItem
+    Friend WithEvents FichierToolStripMenuItem As ToolStripMenuItem
     Friend WithEvents ImporterBaseStripMenuItem As ToolStripMenuItem
     Friend WithEvents ToolStripSeparator1 As ToolStripSeparator
     Friend WithEvents FermerToolStripMenuItem As ToolStripMenuItem
-    Friend WithEvents ActionsToolStripMenuItem1 As ToolStripMenuItem
+    Friend WithEvents ActionsToolStripMenuItem As ToolStripMenuItem
     Friend WithEvents NouveauLivreToolStripMenuItem As ToolStripMenuItem
     Friend WithEvents NouvelAuteurToolStripMenuItem As ToolStripMenuItem
     Friend WithEvents NouvelEmprunteurToolStripMenuItem As ToolStripMenuItem
