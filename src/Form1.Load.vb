@@ -309,7 +309,7 @@ Partial Public Class Form1
         AddHandler PrincipalNewBook.MouseLeave, AddressOf PrincipalButtonLeave
         ' This button and the menu item run the same handler, so they behave alike. Inventory mode
         ' disables both of them.
-        AddHandler PrincipalNewBook.Click, New System.EventHandler(AddressOf NouveauLivreToolStripMenuItem_Click)
+        AddHandler PrincipalNewBook.Click, AddressOf NouveauLivreToolStripMenuItem_Click
 
         With PrincipalNewAuthor
             .Name = "2"
@@ -324,7 +324,7 @@ Partial Public Class Form1
         End With
         AddHandler PrincipalNewAuthor.MouseEnter, AddressOf PrincipalButtonEnter
         AddHandler PrincipalNewAuthor.MouseLeave, AddressOf PrincipalButtonLeave
-        AddHandler PrincipalNewAuthor.Click, New System.EventHandler(AddressOf NouvelAuteurToolStripMenuItem_Click)
+        AddHandler PrincipalNewAuthor.Click, AddressOf NouvelAuteurToolStripMenuItem_Click
 
         With PrincipalNewBorrower
             .Name = "3"
@@ -339,7 +339,7 @@ Partial Public Class Form1
         End With
         AddHandler PrincipalNewBorrower.MouseEnter, AddressOf PrincipalButtonEnter
         AddHandler PrincipalNewBorrower.MouseLeave, AddressOf PrincipalButtonLeave
-        AddHandler PrincipalNewBorrower.Click, New System.EventHandler(AddressOf NouvelEmprunteurToolStripMenuItem_Click)
+        AddHandler PrincipalNewBorrower.Click, AddressOf NouvelEmprunteurToolStripMenuItem_Click
 
         With PrincipalSearch
             .Name = "4"
@@ -354,7 +354,7 @@ Partial Public Class Form1
         End With
         AddHandler PrincipalSearch.MouseEnter, AddressOf PrincipalButtonEnter
         AddHandler PrincipalSearch.MouseLeave, AddressOf PrincipalButtonLeave
-        AddHandler PrincipalSearch.Click, New System.EventHandler(AddressOf ChercherLivreToolStripMenuItem_Click)
+        AddHandler PrincipalSearch.Click, AddressOf ChercherLivreToolStripMenuItem_Click
 
         With PrincipalHelp
             .Name = "5"
@@ -567,20 +567,20 @@ Partial Public Class Form1
             .UseVisualStyleBackColor = True
             .FlatStyle = FlatStyle.System
         End With
-        AddHandler NewAuthor.Click, New System.EventHandler(AddressOf NouvelAuteurToolStripMenuItem_Click)
+        AddHandler NewAuthor.Click, AddressOf NouvelAuteurToolStripMenuItem_Click
         With SubmitBook
             .Name = "SubmitBook"
             .UseVisualStyleBackColor = True
             .FlatStyle = FlatStyle.System
         End With
-        AddHandler SubmitBook.Click, New System.EventHandler(AddressOf SubmitBook_Click)
+        AddHandler SubmitBook.Click, AddressOf SubmitBook_Click
         With BorrowBook
             .Name = "BorrowBook"
             .Text = "EMPRUNTER"
             .UseVisualStyleBackColor = True
             .FlatStyle = FlatStyle.System
         End With
-        AddHandler BorrowBook.Click, New System.EventHandler(AddressOf BorrowBook_Click)
+        AddHandler BorrowBook.Click, AddressOf BorrowBook_Click
 
         ' The theme is applied before the With block, so any property set just below overrides
         ' what the theme set for it. BookTable2 and ReturnTable follow the same order.
@@ -595,7 +595,7 @@ Partial Public Class Form1
             .RowHeadersVisible = False
             .Update()
         End With
-        AddHandler BookTable.Resize, New System.EventHandler(AddressOf BookTableResize)
+        AddHandler BookTable.Resize, AddressOf BookTableResize
 
         With BookCover
             .Name = "BookCover"
@@ -760,7 +760,7 @@ Partial Public Class Form1
             .RowHeadersVisible = False
             .Update()
         End With
-        AddHandler BookTable2.Resize, New System.EventHandler(AddressOf BookTableResize)
+        AddHandler BookTable2.Resize, AddressOf BookTableResize
 
 
         LivrePage2.Controls.AddRange(New Control() {BookResumeLabel, BookRefLabel, BookCotationLabel, BookTagLabel, BookChildTagLabel, BookStateLabel, BookFondLabel, BookResumeValue, BookRefValue, BookCotationValue, BookTagValue, BookChildTagValue, BookStateValue, BookFondValue, BookStateDetailLabel, BookStateDetailValue, BookDewey, SubmitBook2, BookTable2})
@@ -941,7 +941,7 @@ Partial Public Class Form1
             .UseVisualStyleBackColor = True
             .FlatStyle = FlatStyle.System
         End With
-        AddHandler ButtonAuthor.Click, New System.EventHandler(AddressOf ButtonAuthor_Click)
+        AddHandler ButtonAuthor.Click, AddressOf ButtonAuthor_Click
         With AuthorPic
             .Name = "AuthorPic"
             .ContextMenuStrip = MyContextMenu
@@ -1389,8 +1389,8 @@ Partial Public Class Form1
             .RowHeadersVisible = False
             .Update()
         End With
-        AddHandler ReturnTable.CellClick, New DataGridViewCellEventHandler(AddressOf ReturnRowClick)
-        AddHandler ReturnTable.Resize, New System.EventHandler(AddressOf ReturnTableResize)
+        AddHandler ReturnTable.CellClick, AddressOf ReturnRowClick
+        AddHandler ReturnTable.Resize, AddressOf ReturnTableResize
 
         With ReturnBookTitleLabel
             .Name = "ReturnBookTitleLabel"

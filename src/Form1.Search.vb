@@ -168,7 +168,7 @@ Partial Public Class Form1
                                     .Name = Ligne(0)
                                     .Text = InfoDs.Tables(0).Rows(0)(1)
                                 End With
-                                AddHandler LinkToAuthor.LinkClicked, New LinkLabelLinkClickedEventHandler(AddressOf LinkToAuteur)
+                                AddHandler LinkToAuthor.LinkClicked, AddressOf LinkToAuteur
 
                                 Dim InfoUser As New Label
                                 With InfoUser
@@ -393,7 +393,7 @@ Partial Public Class Form1
                                     .Name = Ligne(0)
                                     .Text = InfoDs.Tables(0).Rows(0)(0)
                                 End With
-                                AddHandler LinkToBook.LinkClicked, New LinkLabelLinkClickedEventHandler(AddressOf LinkToLivre)
+                                AddHandler LinkToBook.LinkClicked, AddressOf LinkToLivre
 
                                 Dim InfoBook As New Label
                                 With InfoBook
@@ -648,7 +648,7 @@ Partial Public Class Form1
                                 ' no row highlighted until the user clicks.
                                 TableEmprunteur.ClearSelection()
 
-                                AddHandler TableEmprunteur.Resize, New EventHandler(AddressOf EmpruntTableauResize)
+                                AddHandler TableEmprunteur.Resize, AddressOf EmpruntTableauResize
                                 AddHandler TableEmprunteur.CellMouseDoubleClick, New DataGridViewCellMouseEventHandler(Sub(sender, e)
                                                                                                                           Dim MyTmpTable As DataGridView = sender
                                                                                                                           ' Header cells report an index of -1, so
