@@ -257,7 +257,7 @@ Partial Public Class Form1
 
         ' The line state holds this line's own controls, so the handler receives them directly
         ' without looking them up by name.
-        Dim LineState As New InventoryLineState(Nothing) With {.InventoryIdTextBox = InventoryTextBoxNum, .InventoryCombo = InventoryComboBox, .ControlIndex = Ligne, .ResultBox = InventoryTextBox, .InventoryOwner = Me}
+        Dim LineState As New InventoryIdKeyHandler(Nothing) With {.InventoryIdTextBox = InventoryTextBoxNum, .InventoryCombo = InventoryComboBox, .ControlIndex = Ligne, .ResultBox = InventoryTextBox, .InventoryOwner = Me}
         AddHandler InventoryTextBoxNum.KeyUp, AddressOf LineState.OnInventoryIdKeyUp
 
         If Ligne < 6 Then

@@ -282,66 +282,6 @@ Partial Public Class Form1
     End Class
 
     ''' <summary>
-    ''' Same rules as InventoryIdKeyHandler, for each line that InventoryCorrectionAddLine adds.
-    ''' InventoryOwner is not copied by the constructor.
-    ''' </summary>
-    Friend NotInheritable Class InventoryLineState
-        Public InventoryIdTextBox As TextBox
-        Public InventoryCombo As ComboBox
-        Public ControlIndex As Integer
-        Public ResultBox As TextBox
-        Public InventoryOwner As Form1
-
-        Public Sub New(other As InventoryLineState)
-            If other IsNot Nothing Then
-                InventoryIdTextBox = other.InventoryIdTextBox
-                InventoryCombo = other.InventoryCombo
-                ControlIndex = other.ControlIndex
-                ResultBox = other.ResultBox
-            End If
-        End Sub
-
-        ''' <summary>
-        ''' Hooked to KeyUp, which fires after the keystroke has changed Text, so the check sees the
-        ''' current content.
-        ''' </summary>
-        Friend Sub OnInventoryIdKeyUp(sender As Object, e As KeyEventArgs)
-            ValidateInventoryIdEntry()
-        End Sub
-
-        Friend Sub ValidateInventoryIdEntry()
-            If Not String.IsNullOrEmpty(InventoryIdTextBox.Text) Then
-                InventoryOwner.BookData = InventoryOwner.Biblio.BookFillDataset("SELECT InventoryID FROM Inventory")
-                For Each row As DataRow In InventoryOwner.BookData.Tables(0).Rows
-                    If InventoryIdTextBox.Text = row("InventoryID") Then
-                        InventoryCombo.Enabled = True
-                        Return
-                    End If
-                Next
-                If InventoryOwner.CntrlExistsIn("CotationButton_" & ControlIndex, InventoryOwner.PaneauInventaire) Then InventoryOwner.PaneauInventaire.Controls("CotationButton_" & ControlIndex).Dispose()
-                If InventoryOwner.CntrlExistsIn("AncienValue_" & ControlIndex, InventoryOwner.PaneauInventaire) Then
-                    InventoryOwner.PaneauInventaire.Controls("Ancien_" & ControlIndex)?.Dispose()
-                    InventoryOwner.PaneauInventaire.Controls("New_" & ControlIndex)?.Dispose()
-                    InventoryOwner.PaneauInventaire.Controls("AncienValue_" & ControlIndex)?.Dispose()
-                    InventoryOwner.PaneauInventaire.Controls("NewValue_" & ControlIndex)?.Dispose()
-                End If
-                InventoryCombo.Enabled = False
-                ResultBox.Visible = True
-            Else
-                If InventoryOwner.CntrlExistsIn("CotationButton_" & ControlIndex, InventoryOwner.PaneauInventaire) Then InventoryOwner.PaneauInventaire.Controls("CotationButton_" & ControlIndex).Dispose()
-                If InventoryOwner.CntrlExistsIn("AncienValue_" & ControlIndex, InventoryOwner.PaneauInventaire) Then
-                    InventoryOwner.PaneauInventaire.Controls("Ancien_" & ControlIndex)?.Dispose()
-                    InventoryOwner.PaneauInventaire.Controls("New_" & ControlIndex)?.Dispose()
-                    InventoryOwner.PaneauInventaire.Controls("AncienValue_" & ControlIndex)?.Dispose()
-                    InventoryOwner.PaneauInventaire.Controls("NewValue_" & ControlIndex)?.Dispose()
-                End If
-                InventoryCombo.Enabled = False
-                ResultBox.Visible = True
-            End If
-        End Sub
-    End Class
-
-    ''' <summary>
     ''' Shared selectors for grid columns and cells. They are Shared fields, so every form in the
     ''' process sees the same instances.
     ''' </summary>
